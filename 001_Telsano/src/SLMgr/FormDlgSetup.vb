@@ -1,0 +1,224 @@
+Imports Telsano.Utility
+Imports System.Text.RegularExpressions
+
+Namespace SLMgr
+Partial Public Class FormDlgSetup
+
+#Region "■変数"
+    ''' <summary>
+    ''' INI section that every key of this dialog is read from and written to.
+    ''' </summary>
+    Private _siteId As String
+    Private _ini As New AwIni()
+#End Region
+
+#Region "■構築"
+
+    Public Sub New(ByVal siteId As String, ByVal siteName As String)
+        ' この呼び出しは、Windows フォーム デザイナで必要です。
+        Me.InitializeComponent()
+
+        _siteId = siteId
+        Me.textSiteName.Text = siteName
+
+    End Sub
+
+#End Region
+
+#Region "■イベント"
+    Private Sub FormDlgSetup_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+
+        Me.textTopPageUrl.Text = _ini.GetValue(_siteId, "TopPageUrl", "")
+        Me.textTargetExtensions.Text = _ini.GetValue(_siteId, "TargetExtensions", "html htm shtml shtm text txt asp aspx")
+        Try
+            ' Boolean.Parse accepts only "True" or "False" (any case). Anything else throws, and
+            ' the empty Catch keeps the designer's checked state.
+            Me.checkIncludeEndsWithSlash.Checked = Boolean.Parse(_ini.GetValue(_siteId, "IncludeEndsWithSlash", Boolean.TrueString))
+            ' The checkbox means the opposite of the INI key, so the stored value is negated. If
+            ' the IncludeEndsWithSlash line above throws, this line is skipped and the designer
+            ' default stays.
+            Me.checkWithoutExternalStatus.Checked = Not Boolean.Parse(_ini.GetValue(_siteId, "IncludeExternalDetailed", Boolean.TrueString))
+        Catch
+        End Try
+        Me.textXmlns.Text = _ini.GetValue(_siteId, "Xmlns", "http://www.sitemaps.org/schemas/sitemap/0.9")
+        Try
+            Me.checkIncludeTime.Checked = Boolean.Parse(_ini.GetValue(_siteId, "IncludeTime", Boolean.FalseString))
+        Catch
+        End Try
+        Me.comboDefaultChangefreq.Items.Add("always")
+        Me.comboDefaultChangefreq.Items.Add("hourly")
+        Me.comboDefaultChangefreq.Items.Add("daily")
+        Me.comboDefaultChangefreq.Items.Add("weekly")
+        Me.comboDefaultChangefreq.Items.Add("monthly")
+        Me.comboDefaultChangefreq.Items.Add("yearly")
+        Me.comboDefaultChangefreq.Items.Add("never")
+        ' The item list must be filled first. With DropDownList, text that matches no item leaves
+        ' Text empty, and the next line catches that.
+        Me.comboDefaultChangefreq.Text = _ini.GetValue(_siteId, "DefaultChangefreq", "monthly")
+        If Me.comboDefaultChangefreq.Text = "" Then Me.comboDefaultChangefreq.Text = "monthly"
+
+        Me.comboDefaultPriority.Items.Add("1.0")
+        Me.comboDefaultPriority.Items.Add("0.9")
+        Me.comboDefaultPriority.Items.Add("0.8")
+        Me.comboDefaultPriority.Items.Add("0.7")
+        Me.comboDefaultPriority.Items.Add("0.6")
+        Me.comboDefaultPriority.Items.Add("0.5")
+        Me.comboDefaultPriority.Items.Add("0.4")
+        Me.comboDefaultPriority.Items.Add("0.3")
+        Me.comboDefaultPriority.Items.Add("0.2")
+        Me.comboDefaultPriority.Items.Add("0.1")
+        Me.comboDefaultPriority.Items.Add("0.0")
+        ' Same rule as the change frequency combo: a stored value outside the list falls back to
+        ' "0.5".
+        Me.comboDefaultPriority.Text = _ini.GetValue(_siteId, "DefaultPriority", "0.5")
+        If Me.comboDefaultPriority.Text = "" Then Me.comboDefaultPriority.Text = "0.5"
+        Me.textSitemapUrl.Text = _ini.GetValue(_siteId, "SitemapUrl", "")
+        Try
+            Me.checkUseSitemapValue.Checked = Boolean.Parse(_ini.GetValue(_siteId, "UseSitemapValue", Boolean.TrueString))
+        Catch
+        End Try
+
+        Me.textSitemapLocalDirectory.Text = _ini.GetValue(_siteId, "SitemapLocalDirectory", "")
+        ' One unparsable value here skips the checkboxes after it, which keep their designer
+        ' defaults.
+        Try
+            Me.checkOutputLastmod.Checked = Boolean.Parse(_ini.GetValue(_siteId, "OutputLastmod", Boolean.TrueString))
+            Me.checkOutputChangefreq.Checked = Boolean.Parse(_ini.GetValue(_siteId, "OutputChangefreq", Boolean.TrueString))
+            Me.checkOutputPriority.Checked = Boolean.Parse(_ini.GetValue(_siteId, "OutputPriority", Boolean.TrueString))
+        Catch
+        End Try
+    End Sub
+
+    Private Sub FormDlgSetup_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
+        ' Saves happen only on OK. They update CurrentSiteValue and the INI together, so both stay
+        ' in step.
+        If Me.DialogResult = Windows.Forms.DialogResult.OK Then
+            ' The site name is written here but not read back in FormDlgSetup_Load; it comes from
+            ' the constructor.
+            CurrentSiteValue.SiteName = Me.textSiteName.Text
+            _ini.WriteValue(_siteId, "SiteName", CurrentSiteValue.SiteName)
+
+            CurrentSiteValue.TopPageUrl = Me.textTopPageUrl.Text
+            _ini.WriteValue(_siteId, "TopPageUrl", CurrentSiteValue.TopPageUrl)
+
+            ' Keeps only runs of letters and digits, joined by single spaces, with case unchanged.
+            ' For example ".html, HTM;php" is saved as "html HTM php". Input with no runs is saved
+            ' as "".
+            Dim pattern As String = "(?i)[0-9a-z]+"
+            Dim mc As MatchCollection = Regex.Matches(Me.textTargetExtensions.Text, pattern)
+            If 0 < mc.Count Then
+                Dim temp As String = ""
+                Dim m As System.Text.RegularExpressions.Match
+                For Each m In mc
+                    temp += m.Value & " "
+                Next
+                temp = temp.Trim()
+
+                CurrentSiteValue.TargetExtensions = temp
+            Else
+                CurrentSiteValue.TargetExtensions = ""
+            End If
+            _ini.WriteValue(_siteId, "TargetExtensions", CurrentSiteValue.TargetExtensions)
+
+            CurrentSiteValue.IncludeEndsWithSlash = Me.checkIncludeEndsWithSlash.Checked
+            _ini.WriteValue(_siteId, "IncludeEndsWithSlash", CurrentSiteValue.IncludeEndsWithSlash.ToString())
+
+            ' Stored inverted, to match the load in FormDlgSetup_Load.
+            CurrentSiteValue.IncludeExternalDetailed = Not Me.checkWithoutExternalStatus.Checked
+            _ini.WriteValue(_siteId, "IncludeExternalDetailed", CurrentSiteValue.IncludeExternalDetailed.ToString())
+
+            CurrentSiteValue.Xmlns = Me.textXmlns.Text
+            _ini.WriteValue(_siteId, "Xmlns", CurrentSiteValue.Xmlns)
+
+            ' Only the flag goes to the INI. The format is rebuilt from it, and zzz writes the
+            ' offset, e.g. +09:00.
+            If Me.checkIncludeTime.Checked Then
+                CurrentSiteValue.LastmodFormat = "yyyy-MM-ddTHH:mm:sszzz"
+            Else
+                CurrentSiteValue.LastmodFormat = "yyyy-MM-dd"
+            End If
+            _ini.WriteValue(_siteId, "IncludeTime", Me.checkIncludeTime.Checked.ToString())
+
+            CurrentSiteValue.DefaultChangefreq = Me.comboDefaultChangefreq.Text
+            _ini.WriteValue(_siteId, "DefaultChangefreq", CurrentSiteValue.DefaultChangefreq)
+
+            CurrentSiteValue.DefaultPriority = Me.comboDefaultPriority.Text
+            _ini.WriteValue(_siteId, "DefaultPriority", CurrentSiteValue.DefaultPriority)
+
+            CurrentSiteValue.SitemapUrl = Me.textSitemapUrl.Text
+            _ini.WriteValue(_siteId, "SitemapUrl", CurrentSiteValue.SitemapUrl)
+
+            CurrentSiteValue.UseSitemapValue = Me.checkUseSitemapValue.Checked
+            _ini.WriteValue(_siteId, "UseSitemapValue", CurrentSiteValue.UseSitemapValue.ToString())
+
+            CurrentSiteValue.SitemapLocalDirectory = Me.textSitemapLocalDirectory.Text
+            _ini.WriteValue(_siteId, "SitemapLocalDirectory", CurrentSiteValue.SitemapLocalDirectory)
+
+            CurrentSiteValue.OutputLastmod = Me.checkOutputLastmod.Checked
+            _ini.WriteValue(_siteId, "OutputLastmod", CurrentSiteValue.OutputLastmod.ToString())
+
+            CurrentSiteValue.OutputChangefreq = Me.checkOutputChangefreq.Checked
+            _ini.WriteValue(_siteId, "OutputChangefreq", CurrentSiteValue.OutputChangefreq.ToString())
+
+            CurrentSiteValue.OutputPriority = Me.checkOutputPriority.Checked
+            _ini.WriteValue(_siteId, "OutputPriority", CurrentSiteValue.OutputPriority.ToString())
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Resets only the controls, to the same defaults FormDlgSetup_Load uses. Nothing is written
+    ''' until OK, so Cancel discards the reset.
+    ''' </summary>
+    Private Sub buttonInitialize_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles buttonInitialize.Click
+
+        Dim text As String = "現在のサイトの設定を初期化してもいいですか。    "
+        Dim result As DialogResult = MessageBox.Show(text, "確認", MessageBoxButtons.YesNo, MessageBoxIcon.Information)
+        If result = Windows.Forms.DialogResult.Yes Then
+            Me.textTopPageUrl.Text = ""
+            Me.textTargetExtensions.Text = "html htm shtml shtm text txt asp aspx"
+            Me.checkIncludeEndsWithSlash.Checked = True
+            Me.checkWithoutExternalStatus.Checked = False
+            Me.textXmlns.Text = "http://www.sitemaps.org/schemas/sitemap/0.9"
+            Me.checkIncludeTime.Checked = False
+            Me.comboDefaultChangefreq.Text = "monthly"
+            Me.comboDefaultPriority.Text = "0.5"
+            Me.textSitemapUrl.Text = ""
+            Me.checkUseSitemapValue.Checked = True
+            Me.textSitemapLocalDirectory.Text = ""
+            Me.checkOutputLoc.Checked = True
+            Me.checkOutputLastmod.Checked = True
+            Me.checkOutputChangefreq.Checked = True
+            Me.checkOutputPriority.Checked = True
+        End If
+    End Sub
+
+    Private Sub buttonTopPageUrl_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles buttonTopPageUrl.Click
+        If Me.textTopPageUrl.Text.StartsWith("http://") Then
+            Try
+                System.Diagnostics.Process.Start(Me.textTopPageUrl.Text)
+            Catch
+            End Try
+        End If
+    End Sub
+    Private Sub buttonSitemapUrl_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles buttonSitemapUrl.Click
+        If Me.textSitemapUrl.Text.StartsWith("http://") Then
+            Try
+                System.Diagnostics.Process.Start(Me.textSitemapUrl.Text)
+            Catch
+            End Try
+        End If
+    End Sub
+    Private Sub buttonSitemapLocalDirectory_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles buttonSitemapLocalDirectory.Click
+        Dim dlg As New FolderBrowserDialog()
+        dlg.Description = "ローカル保存フォルダ"
+        ' Preset so the dialog opens at the current folder.
+        dlg.SelectedPath = Me.textSitemapLocalDirectory.Text
+        Dim result As DialogResult = dlg.ShowDialog()
+        If result = Windows.Forms.DialogResult.OK Then
+            Me.textSitemapLocalDirectory.Text = dlg.SelectedPath
+        End If
+    End Sub
+#End Region
+
+End Class
+End Namespace
