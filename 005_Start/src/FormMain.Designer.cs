@@ -565,6 +565,7 @@ namespace Start {
 			this.richRequirements.Size = new Size(475, 125);
 			this.richRequirements.TabIndex = 0;
 			this.richRequirements.Text = "";
+			this.richRequirements.LinkClicked += new LinkClickedEventHandler(this.richRequirements_LinkClicked);
 			// 
 			// menuStrip1
 			// 
