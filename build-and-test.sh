@@ -4,7 +4,7 @@ set -u
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
 status=0
-for project in 00*/src/*.*proj 00*/tests/*.*proj; do
+for project in 00*/src/*.*proj 00*/example/*.*proj 00*/tests/*.*proj; do
     dotnet build "$project" -nologo -v q || status=1
 done
 rm -rf test-results && mkdir test-results
