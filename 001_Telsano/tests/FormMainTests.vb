@@ -111,6 +111,17 @@ Public Class FormMainTests
         Assert.Equal(111, M(Of ListView)("listInternal").Columns(1).Width)
         Assert.False(M(Of ToolStripMenuItem)("menuToolWithoutProxy").Checked)
         Assert.Equal(650, _form.Height)
+
+        ' Xvfb has no window manager to maximize a shown window, so the state is read before Show.
+        Dim unshown As New Form()
+        unshown.Name = "FormMain"
+        Dim settings As New AwFormSettings(IniPath)
+        _ini.WriteValue("FormMain", "WindowState", "Maximized")
+        settings.RestoreWindowState(unshown)
+        Assert.Equal(FormWindowState.Maximized, unshown.WindowState)
+        _ini.WriteValue("FormMain", "WindowState", "Minimized")
+        settings.RestoreWindowState(unshown)
+        Assert.Equal(FormWindowState.Normal, unshown.WindowState)
     End Sub
 
     ' 2
@@ -157,6 +168,18 @@ Public Class FormMainTests
         Assert.Equal("html htm shtml shtm text txt asp aspx", reset)
         Assert.Equal("VB Site", _ini.GetValue("01", "SiteName", ""))
         Assert.Equal("html HTM php", _ini.GetValue("01", "TargetExtensions", ""))
+
+        Dim picked As String = Nothing
+        Dialogs.MessagesOf(Sub() Click("menuToolSetup"),
+                           Sub(dlg)
+                               Member.Get(Of TextBox)(dlg, "textSitemapLocalDirectory").Text = _dir
+                               Dialogs.Click("選択")(dlg)
+                               picked = Member.Get(Of TextBox)(dlg, "textSitemapLocalDirectory").Text
+                               Dialogs.Click("OK")(dlg)
+                           End Sub,
+                           Dialogs.Click("OK"))
+        Assert.Equal(_dir, picked)
+        Assert.Equal(_dir, _ini.GetValue("01", "SitemapLocalDirectory", ""))
     End Sub
 
     ' 4
@@ -204,6 +227,31 @@ Public Class FormMainTests
             Click("menuToolCollect")
             Assert.Equal(New String() {web.Root & "page1.html"}, M(Of ListView)("listInternal").Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
             Assert.Equal("Unknown", M(Of ListView)("listExternal").Items(0).SubItems(2).Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Collect_EscAsksAndCancels()
+        Using web As New WebSite()
+            web.Delay = 150
+            For i As Integer = 0 To 9
+                web.Add("/p" & i & ".html", "<a href=""p" & (i + 1) & ".html"">next</a>")
+            Next
+            _ini.WriteValue("01", "TopPageUrl", web.Root & "p0.html")
+            Start()
+            Dim sent As Boolean = False
+            Dim esc As New Timer()
+            esc.Interval = 50
+            AddHandler esc.Tick, Sub()
+                                     If sent OrElse Not M(Of Boolean)("collecting") Then Return
+                                     sent = True
+                                     GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(_form, New Object() {New KeyEventArgs(Keys.Escape)})
+                                 End Sub
+            esc.Start()
+            Dim messages = Dialogs.MessagesOf(Sub() Click("menuToolCollect"), Dialogs.Click("OK"))
+            esc.Stop()
+            Assert.Equal(New String() {"処理を中断していいですか。"}, messages)
+            Assert.InRange(M(Of ListView)("listInternal").Items.Count, 1, 9)
         End Using
     End Sub
 

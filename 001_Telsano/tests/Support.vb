@@ -94,6 +94,8 @@ Namespace TestSupport
         Public ReadOnly Root As String
         Public ReadOnly Port As Integer
         Public ReadOnly Pages As New Dictionary(Of String, String())
+        ''' <summary>Milliseconds every answer waits.</summary>
+        Public Delay As Integer
 
         Public Sub New()
             Dim probe As New TcpListener(IPAddress.Loopback, 0)
@@ -121,6 +123,7 @@ Namespace TestSupport
                 Catch
                     Return
                 End Try
+                Thread.Sleep(Delay)
                 Dim response As HttpListenerResponse = context.Response
                 Dim page As String() = Nothing
                 If Not Pages.TryGetValue(context.Request.Url.AbsolutePath, page) Then
