@@ -100,13 +100,9 @@ namespace TestSupport
             return (T)target.GetType().GetField(name, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(target);
         }
 
-        public static object Call(object target, string name, params object[] args)
-        {
-            return target.GetType().GetMethod(name, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(target, args);
-        }
     }
 
-    /// <summary>A small web site on 127.0.0.1: path -> (status, content type, body, extra headers).</summary>
+    /// <summary>A small web site on 127.0.0.1: path -> (status, body, Last-Modified, redirect, delay).</summary>
     public class WebSite : IDisposable
     {
         private readonly HttpListener _listener = new HttpListener();
@@ -118,7 +114,6 @@ namespace TestSupport
         {
             public int Status = 200;
             public string Body = "";
-            public string ContentType = "text/html";
             public string LastModified;
             public string RedirectTo;
             public int Delay;
@@ -161,7 +156,7 @@ namespace TestSupport
                     continue;
                 }
                 response.StatusCode = page.Status;
-                response.ContentType = page.ContentType;
+                response.ContentType = "text/html";
                 if (page.LastModified != null) response.AddHeader("Last-Modified", page.LastModified);
                 byte[] data = Encoding.UTF8.GetBytes(page.Body);
                 response.ContentLength64 = data.Length;
@@ -178,12 +173,6 @@ namespace TestSupport
 
     public static class Files
     {
-        /// <summary>The programs join paths with a backslash; MONO_IOMAP=all lets File read them, this makes them plain.</summary>
-        public static string Plain(string path)
-        {
-            return path.Replace('\\', '/');
-        }
-
         public static string TempDir()
         {
             string dir = Path.Combine(Path.GetTempPath(), "slmgr-test-" + Guid.NewGuid().ToString("N"));
