@@ -198,6 +198,20 @@ Public Class FormMainTests
             Assert.Equal(New String() {"http://localhost:" & web.Port & "/ext.html", web.Root, "OK"}, Row(M(Of ListView)("listExternal"), "http://localhost:" & web.Port & "/ext.html"))
             Assert.Equal("合計ページ数: 5 / リストに表示されたページ数: 3", Status)
         End Using
+        _form.Dispose()
+
+        ' A malformed link, an unreadable Last-Modified, a redirect into another folder and a short meta charset.
+        Using web As New WebSite()
+            web.Add("/", "<title>Top</title><a href=""http://[x"">bad</a> <a href=""old.html"">o</a> <a href=""latin.html"">l</a>", "not a date")
+            web.Add("/old.html", "", Nothing, web.Root & "dir/new.html")
+            web.Add("/dir/new.html", "<a href=""leaf.html"">leaf</a>")
+            web.Add("/dir/leaf.html", "<title>Leaf</title>")
+            web.Add("/latin.html", "<meta charset=""iso-8859-1""><title>Café</title>", Nothing, Nothing, "iso-8859-1")
+            Collect(web)
+            Assert.Equal(DateTime.Now.ToString("yyyy-MM-dd"), Row(Sitemap, web.Root)(1))
+            Assert.Equal("OK", Row(M(Of ListView)("listInternal"), web.Root & "dir/leaf.html")(2))
+            Assert.Equal("Café", Row(Sitemap, web.Root & "latin.html")(4))
+        End Using
     End Sub
 
     <Fact>
@@ -270,6 +284,10 @@ Public Class FormMainTests
         Assert.Equal("http://www.sitemaps.org/schemas/sitemap/0.9", doc.DocumentElement.NamespaceURI)
         Assert.Equal(New String() {"loc", "changefreq", "priority"}, doc.DocumentElement.FirstChild.ChildNodes.Cast(Of XmlNode)().Select(Function(n) n.LocalName))
         Assert.Equal(2, doc.DocumentElement.ChildNodes.Count)
+
+        Dim missing As String = Path.Combine(_dir, "missing", "sitemap.xml")
+        Assert.Equal("このファイルには保存できません。", Dialogs.MessagesOf(Sub() Click("menuFileSave"), Dialogs.File(missing, "Save"), Dialogs.Click("OK")).Last())
+        Assert.Equal(Cursors.Default, _form.Cursor)
     End Sub
 
     <Fact>
@@ -288,6 +306,10 @@ Public Class FormMainTests
         Dim file As String = Path.Combine(_dir, "urls.txt")
         Dialogs.MessagesOf(Sub() Click("menuFileSaveUrlList"), Dialogs.File(file, "Save"), Dialogs.Click("OK"))
         Assert.Equal(New String() {"http://a.example/", "http://a.example/b.html"}, System.IO.File.ReadAllLines(file))
+
+        Dim missing As String = Path.Combine(_dir, "missing", "urls.txt")
+        Assert.Equal("このファイルには保存できません。", Dialogs.MessagesOf(Sub() Click("menuFileSaveUrlList"), Dialogs.File(missing, "Save"), Dialogs.Click("OK")).Last())
+        Assert.Equal(Cursors.Default, _form.Cursor)
     End Sub
 
     ' 7
@@ -340,11 +362,14 @@ Public Class FormMainTests
     <Fact>
     Public Sub Proxy_MenuClearsAndRestoresTheDefaultProxy()
         _ini.WriteValue(Product, "menuToolWithoutProxy", "False")
+        WebRequest.DefaultWebProxy = New WebProxy()
         Dim before As IWebProxy = WebRequest.DefaultWebProxy
         Start()
         Click("menuToolWithoutProxy")
         Assert.Null(WebRequest.DefaultWebProxy)
         Click("menuToolWithoutProxy")
+        Assert.Same(before, WebRequest.DefaultWebProxy)
+        Dialogs.MessagesOf(Sub() Click("menuHelpUpdateCheck"), Dialogs.Click("OK"))
         Assert.Same(before, WebRequest.DefaultWebProxy)
     End Sub
 
@@ -378,7 +403,7 @@ Public Class FormMainTests
             Dim xml As String = "<?xml version=""1.0""?><updateinfo xmlns=""http://www.vendor.example/updateinfo""><item><id>018</id><name>SLM</name>" &
                                 "<version>{0}</version><url>http://www.vendor.example/ja/soft/018.html</url><date>2026-12-01</date><message>Fixes.</message></item></updateinfo>"
             web.Add("/u.xml", String.Format(xml, "1.0.0.0"))
-            Dim check As New AwUpdateCheck(web.Root & "u.xml", Encoding.UTF8)
+            Dim check As New AwUpdateCheck("HTTP://127.0.0.1:" & web.Port & "/u.xml", Encoding.UTF8)
             Assert.Equal("2026-12-01", check.GetUpdateInfo("018").Date)
             Assert.Equal("", check.GetUpdateInfo("017").Name)
             Assert.Equal(New String() {"このソフトウェアは最新版です。"}, Dialogs.MessagesOf(Sub() check.ExecuteUpdateCheck("018"), Dialogs.Click("OK")))

@@ -86,7 +86,7 @@ Namespace TestSupport
         End Function
     End Module
 
-    ''' <summary>A small web site on 127.0.0.1: path -> (status, body, Last-Modified).</summary>
+    ''' <summary>A small web site on 127.0.0.1: path -> (body, Last-Modified, redirect, charset).</summary>
     Public Class WebSite
         Implements IDisposable
 
@@ -111,8 +111,8 @@ Namespace TestSupport
             serving.Start()
         End Sub
 
-        Public Sub Add(path As String, body As String, Optional lastModified As String = Nothing)
-            Pages(path) = New String() {body, lastModified}
+        Public Sub Add(path As String, body As String, Optional lastModified As String = Nothing, Optional redirectTo As String = Nothing, Optional charset As String = "utf-8")
+            Pages(path) = New String() {body, lastModified, redirectTo, charset}
         End Sub
 
         Private Sub Serve()
@@ -128,11 +128,16 @@ Namespace TestSupport
                 Dim page As String() = Nothing
                 If Not Pages.TryGetValue(context.Request.Url.AbsolutePath, page) Then
                     response.StatusCode = 404
-                    page = New String() {"not found", Nothing}
+                    page = New String() {"not found", Nothing, Nothing, "utf-8"}
+                End If
+                If page(2) IsNot Nothing Then
+                    response.Redirect(page(2))
+                    response.Close()
+                    Continue While
                 End If
                 response.ContentType = "text/html"
                 If page(1) IsNot Nothing Then response.AddHeader("Last-Modified", page(1))
-                Dim data As Byte() = Encoding.UTF8.GetBytes(page(0))
+                Dim data As Byte() = Encoding.GetEncoding(page(3)).GetBytes(page(0))
                 response.ContentLength64 = data.Length
                 response.OutputStream.Write(data, 0, data.Length)
                 response.Close()

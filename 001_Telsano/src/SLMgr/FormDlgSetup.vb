@@ -193,7 +193,7 @@ Partial Public Class FormDlgSetup
     End Sub
 
     Private Sub buttonTopPageUrl_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles buttonTopPageUrl.Click
-        If Me.textTopPageUrl.Text.StartsWith("http://") Then
+        If Me.textTopPageUrl.Text.StartsWith("http://", StringComparison.OrdinalIgnoreCase) OrElse Me.textTopPageUrl.Text.StartsWith("https://", StringComparison.OrdinalIgnoreCase) Then
             Try
                 System.Diagnostics.Process.Start(Me.textTopPageUrl.Text)
             Catch
@@ -201,7 +201,7 @@ Partial Public Class FormDlgSetup
         End If
     End Sub
     Private Sub buttonSitemapUrl_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles buttonSitemapUrl.Click
-        If Me.textSitemapUrl.Text.StartsWith("http://") Then
+        If Me.textSitemapUrl.Text.StartsWith("http://", StringComparison.OrdinalIgnoreCase) OrElse Me.textSitemapUrl.Text.StartsWith("https://", StringComparison.OrdinalIgnoreCase) Then
             Try
                 System.Diagnostics.Process.Start(Me.textSitemapUrl.Text)
             Catch
@@ -217,6 +217,7 @@ Partial Public Class FormDlgSetup
         If result = Windows.Forms.DialogResult.OK Then
             Me.textSitemapLocalDirectory.Text = dlg.SelectedPath
         End If
+        dlg.Dispose()
     End Sub
 #End Region
 

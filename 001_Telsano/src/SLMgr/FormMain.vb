@@ -296,10 +296,11 @@ Public Class FormMain
         ' リストに追加するロード中
         _fileloading = True
 
+        Dim fileStream As FileStream = Nothing
         Try
 
             ' 選択されたファイルの読込
-            Dim fileStream As FileStream = New FileStream(filename, FileMode.Open, FileAccess.Read)
+            fileStream = New FileStream(filename, FileMode.Open, FileAccess.Read)
             ' The reader matches elements by name only and does not check the sitemap namespace.
             Dim reader As XmlReader = XmlReader.Create(fileStream)
 
@@ -352,7 +353,9 @@ Public Class FormMain
             fileStream = Nothing
 
         Catch
-            ' Nop.
+            ' Rows read before the error stay in the list.
+            If fileStream IsNot Nothing Then fileStream.Close()
+            MessageBox.Show("このファイルは読み込めません。    ", "確認", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End Try
 
         ' リストに追加するロード完了
@@ -409,23 +412,23 @@ Public Class FormMain
 
         ' ファイルを開く、存在している場合ば開く、無い場合は新規に作成
         Dim stream As FileStream
-        If System.IO.File.Exists(filename) Then
-
-            Try
-                ' FileMode.Create truncates the existing file. Failure to open it, for example
-                ' because it is read-only or locked, is reported and nothing is written.
+        Try
+            If System.IO.File.Exists(filename) Then
+                ' FileMode.Create truncates the existing file.
                 stream = New FileStream(filename, FileMode.Create, FileAccess.Write)
-            Catch
+            Else
+                ' This branch runs only when the file did not exist at the time of the check.
+                stream = New FileStream(filename, FileMode.CreateNew, FileAccess.Write)
+            End If
+        Catch
+            ' Failure to open or create the file, for example because it is read-only, locked or
+            ' in a folder that cannot be written to, is reported and nothing is written.
+            Dim MESSAGE As String = "このファイルには保存できません。    "
+            MessageBox.Show(MESSAGE, "確認", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Me.Cursor = Cursors.Default
+            Return
 
-                Dim MESSAGE As String = "このファイルには保存できません。    "
-                MessageBox.Show(MESSAGE, "確認", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                Return
-
-            End Try
-        Else
-            ' This branch runs only when the file did not exist at the time of the check.
-            stream = New FileStream(filename, FileMode.CreateNew, FileAccess.Write)
-        End If
+        End Try
 
 
         Dim sb As StringBuilder = New StringBuilder
@@ -531,7 +534,11 @@ Public Class FormMain
         Next item
         ' Encoding.Default is the system ANSI code page, unlike the UTF-8 used for the XML
         ' sitemap.
-        AwFileProcessing.WriteText(filename, System.Text.Encoding.Default, sb.ToString)
+        If Not AwFileProcessing.WriteText(filename, System.Text.Encoding.Default, sb.ToString) Then
+            Me.Cursor = Cursors.Default
+            MessageBox.Show("このファイルには保存できません。    ", "確認", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Return
+        End If
 
         Dim MESSAGE2 As String = "ファイルを作成しました。    "
         MessageBox.Show(MESSAGE2, "確認", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -664,15 +671,13 @@ Public Class FormMain
             lastmod = ""
 
             ' 初めに LastModified をチェック
-            If "" <> pageData.LastModified Then
-                lastmodDate = DateTime.Parse(pageData.LastModified)
-                ' With the default format, only the date part is kept. With IncludeTime, the time
+            If "" <> pageData.LastModified AndAlso DateTime.TryParse(pageData.LastModified, lastmodDate) Then
+                ' A value that cannot be read as a date is passed over. With the default format, only the date part is kept. With IncludeTime, the time
                 ' and a UTC offset such as +09:00 are added.
                 lastmod = lastmodDate.ToString(CurrentSiteValue.LastmodFormat)
 
                 ' 次に Date
-            ElseIf "" <> pageData.Date Then
-                lastmodDate = DateTime.Parse(pageData.Date)
+            ElseIf "" <> pageData.Date AndAlso DateTime.TryParse(pageData.Date, lastmodDate) Then
                 lastmod = lastmodDate.ToString(CurrentSiteValue.LastmodFormat)
 
             End If
@@ -769,6 +774,9 @@ Public Class FormMain
 
         Dim updateCheck As New AwUpdateCheck("http://www.telsano.example/ja/updateinfo.xml", System.Text.Encoding.UTF8)
         updateCheck.ExecuteUpdateCheck(AppInfo.AppValue.UpdateCheckId)
+
+        ' Later crawls use the proxy again unless the menu says not to.
+        If Not menuToolWithoutProxy.Checked Then WebRequest.DefaultWebProxy = _proxy
 
         ' 待機カーソル
         Me.Cursor = Cursors.[Default]
@@ -1351,8 +1359,11 @@ Public Class FormMain
     ''' <remarks></remarks>
     Private Sub loadExistingSitemap()
 
+        ' The sitemap of an earlier crawl is dropped, so only this site's sitemap gives values.
+        _existingSitemap.RemoveAll()
+
         ' 現在のサイトに URL が設定されている場合
-        If CurrentSiteValue.SitemapUrl.StartsWith("http://") Then
+        If CurrentSiteValue.SitemapUrl.StartsWith("http://", StringComparison.OrdinalIgnoreCase) OrElse CurrentSiteValue.SitemapUrl.StartsWith("https://", StringComparison.OrdinalIgnoreCase) Then
 
             ' リクエスト
             Dim httpWebRequest As HttpWebRequest = CType(WebRequest.Create(CurrentSiteValue.SitemapUrl), HttpWebRequest)
@@ -1395,7 +1406,7 @@ Public Class FormMain
                 httpWebResponse = Nothing
 
             Catch
-                'Nop.
+                If httpWebResponse IsNot Nothing Then httpWebResponse.Close()
             End Try
 
         End If

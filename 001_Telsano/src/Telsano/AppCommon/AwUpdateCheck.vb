@@ -171,7 +171,7 @@ Namespace Telsano.AppCommon
         ''' アップデート情報を記したデータファイルを読み込みます。
         ''' </summary>
         Private Sub loadDataFile()
-            If _dataFileUrl.StartsWith("http://") Then
+            If _dataFileUrl.StartsWith("http://", StringComparison.OrdinalIgnoreCase) OrElse _dataFileUrl.StartsWith("https://", StringComparison.OrdinalIgnoreCase) Then
                 Dim req As HttpWebRequest = DirectCast(WebRequest.Create(_dataFileUrl), HttpWebRequest)
 
                 Dim res As HttpWebResponse = Nothing
@@ -199,6 +199,7 @@ Namespace Telsano.AppCommon
                     res = Nothing
                 Catch
                     '失敗してもキャッチしないでスルーする
+                    If res IsNot Nothing Then res.Close()
                 End Try
             End If
         End Sub

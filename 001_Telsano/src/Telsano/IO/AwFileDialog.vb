@@ -60,6 +60,7 @@ Namespace Telsano.IO
             If result = DialogResult.OK Then
                 retVal = ofd.FileName
             End If
+            ofd.Dispose()
 
             Return retVal
         End Function
@@ -120,6 +121,7 @@ Namespace Telsano.IO
                 Dim message As String = ex.Message + "    "
                 MessageBox.Show(message, "確認", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End Try
+            ofd.Dispose()
 
             Return retVal
         End Function
@@ -178,6 +180,7 @@ Namespace Telsano.IO
             If result = DialogResult.OK Then
                 retVal = sfd.FileName
             End If
+            sfd.Dispose()
 
             Return retVal
         End Function

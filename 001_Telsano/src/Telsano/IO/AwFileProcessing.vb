@@ -82,8 +82,9 @@ Namespace Telsano.IO
         Public Shared Function WriteText(ByVal path As String, ByVal enc As Encoding, ByVal text As String) As Boolean
             Dim retVal As Boolean = True
 
-            Dim sw As New StreamWriter(path, False, enc)
+            Dim sw As StreamWriter = Nothing
             Try
+                sw = New StreamWriter(path, False, enc)
                 sw.Write(text)
                 sw.Close()
             Catch
@@ -271,7 +272,7 @@ Namespace Telsano.IO
             Dim name As String = Path.GetFileNameWithoutExtension(srcPath)
             Dim ext As String = Path.GetExtension(srcPath)
 
-            Dim fixName As String = dir + "\" + name
+            Dim fixName As String = Path.Combine(dir, name)
             retVal = fixName
 
             If File.Exists(fixName + ext) Then

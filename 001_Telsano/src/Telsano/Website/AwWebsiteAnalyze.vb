@@ -113,7 +113,8 @@ Namespace Telsano.Website
             End If
 
             Dim pageText As String = pageData.ContentText
-            Dim linkUrlList As String = getLinkUrlList(url, pageText)
+            ' Relative links are resolved against the address the page was finally served from.
+            Dim linkUrlList As String = getLinkUrlList(If(pageData.Redirected, pageData.ResponseUrl, url), pageText)
             Dim linkUrlListArr() As String = Regex.Split(linkUrlList, CRLF)
             Dim linkUrl As String
             For Each linkUrl In linkUrlListArr
@@ -193,10 +194,10 @@ Namespace Telsano.Website
                         pageData.ContentText = strReader.ReadToEnd()
 
                         Dim currentEnc As Encoding = enc
-                        ' The value runs up to the next double quote, so a charset in single
-                        ' quotes or with later attributes may give a name GetEncoding rejects; the
-                        ' guess is kept then.
-                        Dim charsetEncPtn As String = "(?i)(?<=<\s*meta\s+.+?charset\s*=\s*)[^\x22]+(?=.*?>)"
+                        ' Both <meta charset="..."> and the http-equiv form are read. The value
+                        ' runs up to the next double quote, so a charset in single quotes or with
+                        ' later attributes may give a name GetEncoding rejects; the guess is kept then.
+                        Dim charsetEncPtn As String = "(?i)(?<=<\s*meta\s+.*?charset\s*=\s*[\x22]?)[^\x22]+(?=.*?>)"
                         Dim charsetEncMatch As Match = Regex.Match(pageData.ContentText, charsetEncPtn)
                         If charsetEncMatch.Success Then
                             Try
@@ -242,6 +243,7 @@ Namespace Telsano.Website
                 If httpRes IsNot Nothing Then
                     pageData.StatusCode = httpRes.StatusCode
                     pageData.StatusDescription = httpRes.StatusDescription
+                    httpRes.Close()
                 Else
                     pageData.StatusCode = 0
                     pageData.StatusDescription = [ERROR]
@@ -266,7 +268,9 @@ Namespace Telsano.Website
                 linkUrl = linkUrl.Trim()
 
                 Dim baseUri As New Uri(url)
-                Dim fullUri As New Uri(baseUri, linkUrl)
+                ' A link that makes no valid address is skipped.
+                Dim fullUri As Uri = Nothing
+                If Not Uri.TryCreate(baseUri, linkUrl, fullUri) Then Continue For
                 ' Query keeps the query string but drops the fragment, so "page.html#top" and
                 ' "page.html" count as the same address.
                 Dim fullUrl As String = fullUri.GetLeftPart(UriPartial.Query)
