@@ -288,6 +288,21 @@ public class FormMainTests : IDisposable
             M<TabControl>("tabControl1").SelectedIndex = 1;
             Assert.EndsWith(": " + internalList.Items.Count, Status);
         }
+        _form.Dispose();
+
+        // A malformed link, an unreadable Last-Modified, a redirect into another folder and a short meta charset.
+        using (WebSite site = new WebSite())
+        {
+            site.Add("/", "<title>Top</title><a href=\"http://[x\">bad</a> <a href=\"old.html\">o</a> <a href=\"latin.html\">l</a>", 200, "not a date");
+            site.Pages["/old.html"] = new WebSite.Page { RedirectTo = site.Root + "dir/new.html" };
+            site.Add("/dir/new.html", "<a href=\"leaf.html\">leaf</a>");
+            site.Add("/dir/leaf.html", "<title>Leaf</title>");
+            site.Pages["/latin.html"] = new WebSite.Page { Body = "<meta charset=\"iso-8859-1\"><title>Café</title>", Encoding = Encoding.GetEncoding("iso-8859-1") };
+            Collect(site);
+            Assert.Equal(DateTime.Now.ToString(Today), Row(List("listSitemap"), site.Root)[1]);
+            Assert.Equal("OK", Row(List("listInternal"), site.Root + "dir/leaf.html")[2]);
+            Assert.Equal("Café", Row(List("listSitemap"), site.Root + "latin.html")[4]);
+        }
     }
 
     [Fact]
@@ -415,6 +430,10 @@ public class FormMainTests : IDisposable
         Assert.Equal(new[] { "loc", "lastmod", "priority" }, urls[0].ChildNodes.Cast<XmlNode>().Select(n => n.LocalName));
         Assert.Equal("http://a.example/b.html", urls[1]["loc"].InnerText);
         Assert.Equal("0.5", urls[1]["priority"].InnerText);
+
+        string missing = Path.Combine(_dir, "missing", "sitemap.xml");
+        Assert.Equal("このファイルには保存できません。", Dialogs.MessagesOf(() => ClickButton("buttonSave"), Dialogs.File(missing, "Save"), Dialogs.Click("OK")).Last());
+        Assert.Equal(Cursors.Default, _form.Cursor);
     }
 
     [Fact]
@@ -444,6 +463,10 @@ public class FormMainTests : IDisposable
         var messages = Dialogs.MessagesOf(() => Click("menuFileSaveUrlList"), Dialogs.File(path, "Save"), Dialogs.Click("OK"));
         Assert.Equal("ファイルを作成しました。", messages.Last());
         Assert.Equal(new[] { "http://a.example/", "http://a.example/b.html" }, File.ReadAllLines(path));
+
+        string missing = Path.Combine(_dir, "missing", "urls.txt");
+        Assert.Equal("このファイルには保存できません。", Dialogs.MessagesOf(() => Click("menuFileSaveUrlList"), Dialogs.File(missing, "Save"), Dialogs.Click("OK")).Last());
+        Assert.Equal(Cursors.Default, _form.Cursor);
     }
 
     // 7

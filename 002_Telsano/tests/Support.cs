@@ -102,7 +102,7 @@ namespace TestSupport
 
     }
 
-    /// <summary>A small web site on 127.0.0.1: path -> (status, body, Last-Modified, redirect, delay).</summary>
+    /// <summary>A small web site on 127.0.0.1: path -> (status, body, Last-Modified, redirect, delay, encoding).</summary>
     public class WebSite : IDisposable
     {
         private readonly HttpListener _listener = new HttpListener();
@@ -117,6 +117,7 @@ namespace TestSupport
             public string LastModified;
             public string RedirectTo;
             public int Delay;
+            public Encoding Encoding = Encoding.UTF8;
         }
 
         public WebSite()
@@ -158,7 +159,7 @@ namespace TestSupport
                 response.StatusCode = page.Status;
                 response.ContentType = "text/html";
                 if (page.LastModified != null) response.AddHeader("Last-Modified", page.LastModified);
-                byte[] data = Encoding.UTF8.GetBytes(page.Body);
+                byte[] data = page.Encoding.GetBytes(page.Body);
                 response.ContentLength64 = data.Length;
                 response.OutputStream.Write(data, 0, data.Length);
                 response.Close();

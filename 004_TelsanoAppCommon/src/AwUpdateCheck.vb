@@ -172,7 +172,8 @@ Public Class AwUpdateCheck
 
 	Private Sub loadDataFile()
 
-		If Not Me._dataFileUrl.StartsWith("http://") Then Return
+		If Not (Me._dataFileUrl.StartsWith("http://", StringComparison.OrdinalIgnoreCase) _
+		OrElse Me._dataFileUrl.StartsWith("https://", StringComparison.OrdinalIgnoreCase)) Then Return
 
 		Dim request As HttpWebRequest = CType( System.Net.WebRequest.Create( Me._dataFileUrl ), HttpWebRequest )
 		Dim response As HttpWebResponse = Nothing
@@ -196,6 +197,7 @@ Public Class AwUpdateCheck
 			response.Close()
 			response = Nothing
 		Catch
+			If Not response Is Nothing Then response.Close()
 		End Try
 	End Sub
 

@@ -141,7 +141,7 @@ Public Class AppCommonTests
             Assert.Equal(New String() {"このソフトウェアは最新版です。"}, Dialogs.MessagesOf(Sub() check.ExecuteUpdateCheck("018"), Dialogs.Click("OK")))
 
             web.Add("/u.xml", String.Format(xml, "1.1"))
-            check = New AwUpdateCheck(web.Root & "u.xml", Encoding.UTF8)
+            check = New AwUpdateCheck("HTTP://127.0.0.1:" & web.Port & "/u.xml", Encoding.UTF8)
             Dim newer As String = Dialogs.MessagesOf(Sub() check.ExecuteUpdateCheck("018"), Dialogs.Click("No")).Single()
             Assert.StartsWith("このソフトウェアはアップデートされました。", newer)
             Assert.Contains("最新版のバージョン： 1.1", newer)

@@ -729,7 +729,8 @@ namespace SLMgr
 
         private void buttonTopPageUrl_Click(object sender, EventArgs e)
         {
-            if (textTopPageUrl.Text.StartsWith("http://"))
+            if (textTopPageUrl.Text.StartsWith("http://", StringComparison.OrdinalIgnoreCase)
+                || textTopPageUrl.Text.StartsWith("https://", StringComparison.OrdinalIgnoreCase))
             {
                 try { System.Diagnostics.Process.Start(textTopPageUrl.Text); }
                 catch { }
@@ -738,7 +739,8 @@ namespace SLMgr
 
         private void buttonSitemapUrl_Click(object sender, EventArgs e)
         {
-            if (textSitemapUrl.Text.StartsWith("http://"))
+            if (textSitemapUrl.Text.StartsWith("http://", StringComparison.OrdinalIgnoreCase)
+                || textSitemapUrl.Text.StartsWith("https://", StringComparison.OrdinalIgnoreCase))
             {
                 try { System.Diagnostics.Process.Start(textSitemapUrl.Text); }
                 catch { }
@@ -758,6 +760,7 @@ namespace SLMgr
             {
                 textSitemapLocalDirectory.Text = dialog.SelectedPath;
             }
+            dialog.Dispose();
         }
     }
 }

@@ -195,8 +195,9 @@ namespace SLMgr
 				// load.
 				_fileloading = true;
 
+				FileStream fileStream = null;
 				try {
-					FileStream fileStream = new FileStream(fileName, FileMode.Open, FileAccess.Read);
+					fileStream = new FileStream(fileName, FileMode.Open, FileAccess.Read);
 					XmlReader xr = XmlReader.Create(fileStream);
 					// Every element named url at any depth becomes a row, and each loc, lastmod,
 					// changefreq or priority inside it overwrites the previous value. The title
@@ -230,7 +231,7 @@ namespace SLMgr
 							ListViewItem item = new ListViewItem(new string[]
 							{ psData.Loc, psData.Lastmod, psData.Changefreq, psData.Priority, "" });
 							this.listSitemap.Items.Add(item);
-							// Any exception while reading ends the load silently. Rows added
+							// Any exception while reading ends the load with a message. Rows added
 							// before the error stay in the list, and the counters match them.
 							_sitemapPageCount++;
 							_totalPageCount++;
@@ -243,6 +244,8 @@ namespace SLMgr
 					fileStream = null;
 				}
 				catch {
+					if (fileStream != null) fileStream.Close();
+					MessageBox.Show("このファイルは読み込めません。    ", "確認", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
 				}
 
 				_fileloading = false;
@@ -277,21 +280,22 @@ namespace SLMgr
 				if (fileName != "") {
 					this.Cursor = Cursors.WaitCursor;
 					FileStream fileStream;
-					// An existing file is truncated with FileMode.Create, and a failure to open it
-					// ends the save with a message. A new file uses FileMode.CreateNew, which
-					// throws if a file of that name appears in the meantime.
-					if (File.Exists(fileName)) {
-						try {
+					// An existing file is truncated with FileMode.Create. A new file uses
+					// FileMode.CreateNew, which throws if a file of that name appears in the
+					// meantime. A failure to open or create the file ends the save with a message.
+					try {
+						if (File.Exists(fileName)) {
 							fileStream = new FileStream(fileName, FileMode.Create, FileAccess.Write);
 						}
-						catch {
-							message = "このファイルには保存できません。    ";
-							MessageBox.Show(message, "確認", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
-							return;
+						else {
+							fileStream = new FileStream(fileName, FileMode.CreateNew, FileAccess.Write);
 						}
 					}
-					else {
-						fileStream = new FileStream(fileName, FileMode.CreateNew, FileAccess.Write);
+					catch {
+						message = "このファイルには保存できません。    ";
+						MessageBox.Show(message, "確認", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+						this.Cursor = Cursors.Default;
+						return;
 					}
 					StringBuilder sb = new StringBuilder();
 					XmlWriterSettings settings = new XmlWriterSettings();
@@ -366,7 +370,11 @@ namespace SLMgr
 					sb.AppendLine(item.SubItems[0].Text);
 				}
 
-				AwFileProcessing.WriteText(fileName, Encoding.Default, sb.ToString());
+				if (!AwFileProcessing.WriteText(fileName, Encoding.Default, sb.ToString())) {
+					this.Cursor = Cursors.Default;
+					MessageBox.Show("このファイルには保存できません。    ", "確認", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+					return;
+				}
 				message = "ファイルを作成しました。    ";
 				MessageBox.Show(message, "確認", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
 				this.Cursor = Cursors.Default;
@@ -452,14 +460,12 @@ namespace SLMgr
 				Application.DoEvents();
 				string lastMod = "";
 				// The Last-Modified header is preferred and the Date header is used only when it
-				// is empty. DateTime.Parse throws on a value it cannot read, and nothing here
-				// catches that.
-				if (pd.LastModified != "") {
-					DateTime dt = DateTime.Parse(pd.LastModified);
+				// is empty or cannot be read as a date.
+				DateTime dt;
+				if (pd.LastModified != "" && DateTime.TryParse(pd.LastModified, out dt)) {
 					lastMod = dt.ToString(CurrentSiteValue.LastmodFormat);
 				}
-				else if (pd.Date != "") {
-					DateTime dt = DateTime.Parse(pd.Date);
+				else if (pd.Date != "" && DateTime.TryParse(pd.Date, out dt)) {
 					lastMod = dt.ToString(CurrentSiteValue.LastmodFormat);
 				}
 				string status = pd.StatusDescription;
@@ -522,13 +528,14 @@ namespace SLMgr
 		{
 			this.Cursor = Cursors.WaitCursor;
 
-			// Clearing the default proxy here also affects later crawls, whatever the menu check
-			// shows.
+			// The update check runs without a proxy; later crawls use it again unless the menu
+			// says not to.
 			WebRequest.DefaultWebProxy = null;
 			Telsano.AppCommon.AwUpdateCheck updateCheck =
 					new Telsano.AppCommon.AwUpdateCheck(
 							"http://www.vendor.example/ja/updateinfo.xml", Encoding.UTF8);
 			updateCheck.ExecuteUpdateCheck(AppInfo.AppValue.UpdateCheckId);
+			if (!this.menuToolWithoutProxy.Checked) WebRequest.DefaultWebProxy = _proxy;
 
 			this.Cursor = Cursors.Default;
 		}
@@ -879,7 +886,10 @@ namespace SLMgr
 
 		private void loadExistingSitemap()
 		{
-			if (CurrentSiteValue.SitemapUrl.StartsWith("http://")) {
+			// The sitemap of an earlier crawl is dropped, so only this site's sitemap gives values.
+			_existingSitemap.RemoveAll();
+			if (CurrentSiteValue.SitemapUrl.StartsWith("http://", StringComparison.OrdinalIgnoreCase)
+					|| CurrentSiteValue.SitemapUrl.StartsWith("https://", StringComparison.OrdinalIgnoreCase)) {
 				HttpWebRequest req = (HttpWebRequest)WebRequest.Create(CurrentSiteValue.SitemapUrl);
 				HttpWebResponse res = null;
 
@@ -906,13 +916,13 @@ namespace SLMgr
 						resStream.Close();
 						resStream = null;
 					}
-					// The response is closed even when the status is not OK, but only if no
-					// exception occurs before this point. Network and parse errors are ignored,
-					// which leaves no existing-sitemap values.
+					// The response is closed whatever the status. Network and parse errors are
+					// ignored, which leaves no existing-sitemap values.
 					res.Close();
 					res = null;
 				}
 				catch {
+					if (res != null) res.Close();
 				}
 			}
 		}

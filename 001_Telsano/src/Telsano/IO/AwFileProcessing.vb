@@ -53,7 +53,7 @@ Namespace Telsano.IO
                 Return Nothing
             End If
 
-            Dim fs As FileStream
+            Dim fs As FileStream = Nothing
             Try
                 fs = File.OpenRead(path)
                 Dim fileSize As Integer = Fix(fs.Length)
@@ -61,6 +61,7 @@ Namespace Telsano.IO
                 fs.Read(retVal, 0, fileSize)
                 fs.Close()
             Catch
+                If fs IsNot Nothing Then fs.Close()
                 retVal = Nothing
             Finally
                 fs = Nothing
@@ -108,7 +109,7 @@ Namespace Telsano.IO
         Public Shared Function WriteBytes(ByVal path As String, ByVal bytes() As Byte) As Boolean
             Dim retVal As Boolean = True
 
-            Dim fs As FileStream
+            Dim fs As FileStream = Nothing
             Try
                 fs = File.Create(path)
                 If Not bytes Is Nothing Then
@@ -116,6 +117,7 @@ Namespace Telsano.IO
                 End If
                 fs.Close()
             Catch
+                If fs IsNot Nothing Then fs.Close()
                 retVal = False
             Finally
                 fs = Nothing

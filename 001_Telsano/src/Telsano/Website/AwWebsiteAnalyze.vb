@@ -248,6 +248,11 @@ Namespace Telsano.Website
                     pageData.StatusCode = 0
                     pageData.StatusDescription = [ERROR]
                 End If
+            Catch ex As IOException
+                ' Reading the body failed, for example on a dropped connection.
+                If httpRes IsNot Nothing Then httpRes.Close()
+                pageData.StatusCode = 0
+                pageData.StatusDescription = [ERROR]
             End Try
 
             Return pageData

@@ -66,6 +66,9 @@ namespace Telsano.AppCommon
             string pszPath, int dwFileAttributes, ref SHFILEINFO psfi,
             int cbFileInfo, int uFlags);
 
+        [DllImport("user32.dll", EntryPoint = "DestroyIcon")]
+        private static extern bool apiDestroyIcon(IntPtr hIcon);
+
         private IContainer components = null;
         private LinkLabel linkLabelCopyright;
         private Label label2;
@@ -404,6 +407,7 @@ namespace Telsano.AppCommon
             if (hSuccess != IntPtr.Zero)
             {
                 image = Icon.FromHandle(shinfo.hIcon).ToBitmap();
+                apiDestroyIcon(shinfo.hIcon);
             }
             else
             {

@@ -188,7 +188,8 @@ namespace Telsano.AppCommon
 		/// </summary>
 		private void loadDataFile()
 		{
-			if (this._dataFileUrl.StartsWith("http://"))
+			if (this._dataFileUrl.StartsWith("http://", StringComparison.OrdinalIgnoreCase)
+				|| this._dataFileUrl.StartsWith("https://", StringComparison.OrdinalIgnoreCase))
 			{
 				HttpWebRequest request		= (HttpWebRequest)WebRequest.Create(this._dataFileUrl);
 				HttpWebResponse response 	= null;
@@ -225,7 +226,10 @@ namespace Telsano.AppCommon
 					response.Close();
 					response = null;
 				}
-				catch {}
+				catch
+				{
+					if (response != null) response.Close();
+				}
 			}
 		}
 	}

@@ -79,6 +79,7 @@ namespace Telsano.IO
             {
                 result = ofd.FileName;
             }
+            ofd.Dispose();
             return result;
         }
 
@@ -161,6 +162,7 @@ namespace Telsano.IO
                 string msg = ex.Message + "    ";
                 MessageBox.Show(msg, "確認", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
             }
+            ofd.Dispose();
 
             return result;
         }
@@ -235,6 +237,7 @@ namespace Telsano.IO
             {
                 result = sfd.FileName;
             }
+            sfd.Dispose();
             return result;
         }
 

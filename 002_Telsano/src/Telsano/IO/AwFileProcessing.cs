@@ -47,9 +47,10 @@ namespace Telsano.IO
 				return null;
 			}
 			
+			FileStream fs	= null;
 			try
 			{
-				FileStream fs	= File.OpenRead(path);
+				fs				= File.OpenRead(path);
 				int numBytesToRead	= (int)fs.Length;
 				wBytes				= new byte[numBytesToRead];
 				fs.Read(wBytes,0,numBytesToRead);
@@ -57,6 +58,7 @@ namespace Telsano.IO
 			}
 			catch
 			{
+				if (fs != null) fs.Close();
 				wBytes				= null;
 			}
 			GC.Collect();
@@ -74,9 +76,10 @@ namespace Telsano.IO
 		public static bool WriteText(string path, Encoding enc, string text)
 		{
 			bool result	= true;
-			StreamWriter sw	= new StreamWriter(path, false, enc);
+			StreamWriter sw	= null;
 			try
 			{
+				sw	= new StreamWriter(path, false, enc);
 				sw.Write(text);
 				sw.Close();
 			}
@@ -99,10 +102,10 @@ namespace Telsano.IO
 		public static bool WriteBytes(string path, byte[] bytes)
 		{
 			bool result			= true;
-		    
+			FileStream fs		= null;
 			try
 			{
-				FileStream fs	= File.Create(path);
+				fs				= File.Create(path);
 				if(bytes != null)
 				{
 					fs.Write(bytes, 0, bytes.Length);
@@ -111,6 +114,7 @@ namespace Telsano.IO
 			}
 			catch
 			{
+				if (fs != null) fs.Close();
 				result	= false;
 			}
 			GC.Collect();
@@ -268,16 +272,16 @@ namespace Telsano.IO
 				string fileName		= Path.GetFileNameWithoutExtension(srcPath);
 				string extend		= Path.GetExtension(srcPath);
 
-				string uniqueDstPath= dirPath + @"\" + fileName;;
+				string uniqueDstPath= Path.Combine(dirPath, fileName);
 
 				if (File.Exists(uniqueDstPath + extend))
 				{
 					int counter = 1;
-					uniqueDstPath		= dirPath + @"\" + fileName + "(1)";
+					uniqueDstPath		= Path.Combine(dirPath, fileName) + "(1)";
 					while(File.Exists(uniqueDstPath + extend))
 					{
 						counter++;
-						uniqueDstPath	= dirPath + @"\" + fileName + "(" + counter.ToString() + ")";
+						uniqueDstPath	= Path.Combine(dirPath, fileName) + "(" + counter.ToString() + ")";
 					}
 				}
 

@@ -157,8 +157,8 @@ namespace Telsano.Website
 				if (this.PageDataAdded != null)this.PageDataAdded(this, new EventArgs());
 			}
 
-			// ファイルに含まれているURLを取得する
-			string urlList	= this.getLinkUrlList(url, pageData.ContentText);
+			// ファイルに含まれているURLを取得する（リダイレクト先のURLを基準にする）
+			string urlList	= this.getLinkUrlList(pageData.Redirected ? pageData.ResponseUrl : url, pageData.ContentText);
 
 			// リンク先のファイル情報を取得して、コレクションに追加する
 			string[] arrUrlList = Regex.Split(urlList, AwWebsiteAnalyze.CRLF);
@@ -242,9 +242,9 @@ namespace Telsano.Website
 						StreamReader streamReader	= new StreamReader(resStream, enc);
 						pageData.ContentText	= streamReader.ReadToEnd();
 						
-						//<meta http-equiv="Content-Type" content="text/html; charset=Shift_JIS">から文字コードを取得します。
+						//<meta http-equiv="Content-Type" content="text/html; charset=Shift_JIS">または<meta charset="Shift_JIS">から文字コードを取得します。
 						Encoding metaEnc		= enc;
-						string metaPattern		= @"(?i)(?<=<\s*meta\s+.+?charset\s*=\s*)[^\x22]+(?=.*?>)";
+						string metaPattern		= @"(?i)(?<=<\s*meta\s+.*?charset\s*=\s*[\x22]?)[^\x22]+(?=.*?>)";
 						Match metaMatch			= Regex.Match(pageData.ContentText, metaPattern);
 						if (metaMatch.Success)
 						{
@@ -257,6 +257,8 @@ namespace Telsano.Website
 						pageData.Encoding		= metaEnc;
 						if (enc != metaEnc)
 						{
+							streamReader.Close();
+							response.Close();
 							request				= (HttpWebRequest)WebRequest.Create(url);
 							response			= (HttpWebResponse)request.GetResponse();					
 							resStream			= response.GetResponseStream();
@@ -283,12 +285,20 @@ namespace Telsano.Website
 				{
 					pageData.StatusCode			= response.StatusCode;
 					pageData.StatusDescription	= response.StatusDescription;
+					response.Close();
 				}
 				else
 				{
 					pageData.StatusCode			= 0;
 					pageData.StatusDescription	= AwWebsiteAnalyze.ERROR;
 				}
+			}
+			catch(IOException)
+			{
+				// 本文の読み込みに失敗した場合
+				if (response != null) response.Close();
+				pageData.StatusCode			= 0;
+				pageData.StatusDescription	= AwWebsiteAnalyze.ERROR;
 			}
 
 			return pageData;
@@ -314,7 +324,9 @@ namespace Telsano.Website
 				string linkUrlString = str.Trim(new char[]{'"'}).Trim();
 				Uri refUri;
 				refUri = new Uri(url);
-				Uri linkUri			= new Uri(refUri, linkUrlString);
+				// 有効なURLにならないリンクは飛ばす
+				Uri linkUri;
+				if (!Uri.TryCreate(refUri, linkUrlString, out linkUri)) continue;
 				string linkUrl		= linkUri.GetLeftPart(UriPartial.Query);
 				urlList				= urlList + linkUrl + AwWebsiteAnalyze.CRLF;
 			}

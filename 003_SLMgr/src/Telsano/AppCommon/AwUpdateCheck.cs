@@ -217,7 +217,7 @@ namespace Telsano.AppCommon {
 		/// </summary>
 		private void loadDataFile() {
 			// HTTP プロトコルによる URL のファイルへの問合わせを行うためのリクエスト情報の作成
-			if( _dataFileUrl.StartsWith( "http://" ) ) {
+			if( _dataFileUrl.StartsWith( "http://", StringComparison.OrdinalIgnoreCase ) || _dataFileUrl.StartsWith( "https://", StringComparison.OrdinalIgnoreCase ) ) {
 				// HTTP プロトコルによる URL のファイルの場合
 				HttpWebRequest request = (HttpWebRequest)WebRequest.Create( _dataFileUrl );
 				HttpWebResponse response = null;
@@ -249,6 +249,7 @@ namespace Telsano.AppCommon {
 					response.Close();
 					response = null;
 				} catch {
+					if( response != null ) response.Close();
 				}
 			}
 		}
