@@ -427,7 +427,6 @@ Public Class FormMain
             MessageBox.Show(MESSAGE, "確認", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Me.Cursor = Cursors.Default
             Return
-
         End Try
 
 
@@ -672,8 +671,9 @@ Public Class FormMain
 
             ' 初めに LastModified をチェック
             If "" <> pageData.LastModified AndAlso DateTime.TryParse(pageData.LastModified, lastmodDate) Then
-                ' A value that cannot be read as a date is passed over. With the default format, only the date part is kept. With IncludeTime, the time
-                ' and a UTC offset such as +09:00 are added.
+                ' A value that cannot be read as a date is passed over. With the default format,
+                ' only the date part is kept. With IncludeTime, the time and a UTC offset such as
+                ' +09:00 are added.
                 lastmod = lastmodDate.ToString(CurrentSiteValue.LastmodFormat)
 
                 ' 次に Date
