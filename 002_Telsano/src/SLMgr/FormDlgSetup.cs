@@ -547,42 +547,42 @@ namespace SLMgr
 
         private void FormDlgSetup_Load(object sender, EventArgs e)
         {
-            textTopPageUrl.Text = _ini.GetValue(_siteId, "TopPageUrl", "");
-            textTargetExtensions.Text = _ini.GetValue(_siteId, "TargetExtensions", "html htm shtml shtm text txt asp aspx");
+            textTopPageUrl.Text = _ini.GetValue(_siteId, IniKeyValue.TopPageUrl, "");
+            textTargetExtensions.Text = _ini.GetValue(_siteId, IniKeyValue.TargetExtensions, CurrentSiteValue.TargetExtensionsDefaultValue);
 
             // A stored value that is not "True" or "False" makes bool.Parse throw; the empty catch
             // leaves the designer default, and any later line in the same try is skipped too.
             try
             {
-                checkIncludeEndsWithSlash.Checked = bool.Parse(_ini.GetValue(_siteId, "IncludeEndsWithSlash", bool.TrueString));
+                checkIncludeEndsWithSlash.Checked = bool.Parse(_ini.GetValue(_siteId, IniKeyValue.IncludeEndsWithSlash, bool.TrueString));
                 // The file stores the inverse of the box: IncludeExternalDetailed true means the
                 // "skip external status" box is unchecked, and FormClosing writes the negation
                 // back.
-                checkWithoutExternalStatus.Checked = !bool.Parse(_ini.GetValue(_siteId, "IncludeExternalDetailed", bool.TrueString));
+                checkWithoutExternalStatus.Checked = !bool.Parse(_ini.GetValue(_siteId, IniKeyValue.IncludeExternalDetailed, bool.TrueString));
             }
             catch { }
 
 
-            textXmlns.Text = _ini.GetValue(_siteId, "Xmlns", "http://www.sitemaps.org/schemas/sitemap/0.9");
+            textXmlns.Text = _ini.GetValue(_siteId, IniKeyValue.Xmlns, CurrentSiteValue.XmlnsDefaultValue);
             try
             {
-                checkIncludeTime.Checked = bool.Parse(_ini.GetValue(_siteId, "IncludeTime", bool.FalseString));
+                checkIncludeTime.Checked = bool.Parse(_ini.GetValue(_siteId, IniKeyValue.IncludeTime, bool.FalseString));
             }
             catch { }
 
             // The items are added on every Load, so they must not also be added in the designer or
             // a second Load would list them twice.
-            comboDefaultChangefreq.Items.Add("always");
-            comboDefaultChangefreq.Items.Add("hourly");
-            comboDefaultChangefreq.Items.Add("daily");
-            comboDefaultChangefreq.Items.Add("weekly");
-            comboDefaultChangefreq.Items.Add("monthly");
-            comboDefaultChangefreq.Items.Add("yearly");
-            comboDefaultChangefreq.Items.Add("never");
+            comboDefaultChangefreq.Items.Add(ChangefreqValue.Always);
+            comboDefaultChangefreq.Items.Add(ChangefreqValue.Hourly);
+            comboDefaultChangefreq.Items.Add(ChangefreqValue.Daily);
+            comboDefaultChangefreq.Items.Add(ChangefreqValue.Weekly);
+            comboDefaultChangefreq.Items.Add(ChangefreqValue.Monthly);
+            comboDefaultChangefreq.Items.Add(ChangefreqValue.Yearly);
+            comboDefaultChangefreq.Items.Add(ChangefreqValue.Never);
             // The lists are DropDownList, so a stored text that matches no item is not selected
             // and Text reads back empty; the next line then falls back to the default.
-            comboDefaultChangefreq.Text = _ini.GetValue(_siteId, "DefaultChangefreq", "monthly");
-            if ("" == comboDefaultChangefreq.Text) comboDefaultChangefreq.Text = "monthly";
+            comboDefaultChangefreq.Text = _ini.GetValue(_siteId, IniKeyValue.DefaultChangefreq, ChangefreqValue.Monthly);
+            if ("" == comboDefaultChangefreq.Text) comboDefaultChangefreq.Text = ChangefreqValue.Monthly;
 
             comboDefaultPriority.Items.Add("1.0");
             comboDefaultPriority.Items.Add("0.9");
@@ -597,24 +597,24 @@ namespace SLMgr
             comboDefaultPriority.Items.Add("0.0");
             // Stored priority must match an item's text exactly, e.g. "0.5" and not ".5", or the
             // fallback to "0.5" applies.
-            comboDefaultPriority.Text = _ini.GetValue(_siteId, "DefaultPriority", "0.5");
+            comboDefaultPriority.Text = _ini.GetValue(_siteId, IniKeyValue.DefaultPriority, "0.5");
             if ("" == comboDefaultPriority.Text) comboDefaultPriority.Text = "0.5";
 
-            textSitemapUrl.Text = _ini.GetValue(_siteId, "SitemapUrl", "");
+            textSitemapUrl.Text = _ini.GetValue(_siteId, IniKeyValue.SitemapUrl, "");
             try
             {
-                checkUseSitemapValue.Checked = bool.Parse(_ini.GetValue(_siteId, "UseSitemapValue", bool.TrueString));
+                checkUseSitemapValue.Checked = bool.Parse(_ini.GetValue(_siteId, IniKeyValue.UseSitemapValue, bool.TrueString));
             }
             catch { }
 
-            textSitemapLocalDirectory.Text = _ini.GetValue(_siteId, "SitemapLocalDirectory", "");
+            textSitemapLocalDirectory.Text = _ini.GetValue(_siteId, IniKeyValue.SitemapLocalDirectory, "");
             // One bad value here stops the remaining Output flags from loading, so they keep their
             // designer default of checked.
             try
             {
-                checkOutputLastmod.Checked = bool.Parse(_ini.GetValue(_siteId, "OutputLastmod", bool.TrueString));
-                checkOutputChangefreq.Checked = bool.Parse(_ini.GetValue(_siteId, "OutputChangefreq", bool.TrueString));
-                checkOutputPriority.Checked = bool.Parse(_ini.GetValue(_siteId, "OutputPriority", bool.TrueString));
+                checkOutputLastmod.Checked = bool.Parse(_ini.GetValue(_siteId, IniKeyValue.OutputLastmod, bool.TrueString));
+                checkOutputChangefreq.Checked = bool.Parse(_ini.GetValue(_siteId, IniKeyValue.OutputChangefreq, bool.TrueString));
+                checkOutputPriority.Checked = bool.Parse(_ini.GetValue(_siteId, IniKeyValue.OutputPriority, bool.TrueString));
             }
             catch { }
         }
@@ -628,10 +628,10 @@ namespace SLMgr
                 // Each value is set in CurrentSiteValue first and then persisted, so the running
                 // program sees the edit without reading the file again.
                 CurrentSiteValue.SiteName = textSiteName.Text;
-                _ini.WriteValue(_siteId, "SiteName", CurrentSiteValue.SiteName);
+                _ini.WriteValue(_siteId, IniKeyValue.SiteName, CurrentSiteValue.SiteName);
 
                 CurrentSiteValue.TopPageUrl = textTopPageUrl.Text;
-                _ini.WriteValue(_siteId, "TopPageUrl", CurrentSiteValue.TopPageUrl);
+                _ini.WriteValue(_siteId, IniKeyValue.TopPageUrl, CurrentSiteValue.TopPageUrl);
 
                 // Only ASCII letters and digits survive as extensions; separators and dots are
                 // dropped. Example: ".html, HTM;php" is saved as "html HTM php", and input with no
@@ -643,7 +643,7 @@ namespace SLMgr
                     string line = "";
                     foreach (System.Text.RegularExpressions.Match ma in mc)
                     {
-                        line += (ma.Value + " ");
+                        line += ma.Value + " ";
                     }
                     line = line.Trim();
                     CurrentSiteValue.TargetExtensions = line;
@@ -652,46 +652,46 @@ namespace SLMgr
                 {
                     CurrentSiteValue.TargetExtensions = "";
                 }
-                _ini.WriteValue(_siteId, "TargetExtensions", CurrentSiteValue.TargetExtensions);
+                _ini.WriteValue(_siteId, IniKeyValue.TargetExtensions, CurrentSiteValue.TargetExtensions);
 
                 CurrentSiteValue.IncludeEndsWithSlash = checkIncludeEndsWithSlash.Checked;
-                _ini.WriteValue(_siteId, "IncludeEndsWithSlash", CurrentSiteValue.IncludeEndsWithSlash.ToString());
+                _ini.WriteValue(_siteId, IniKeyValue.IncludeEndsWithSlash, CurrentSiteValue.IncludeEndsWithSlash.ToString());
                 CurrentSiteValue.IncludeExternalDetailed = !checkWithoutExternalStatus.Checked;
-                _ini.WriteValue(_siteId, "IncludeExternalDetailed", CurrentSiteValue.IncludeExternalDetailed.ToString());
+                _ini.WriteValue(_siteId, IniKeyValue.IncludeExternalDetailed, CurrentSiteValue.IncludeExternalDetailed.ToString());
 
                 CurrentSiteValue.Xmlns = textXmlns.Text;
-                _ini.WriteValue(_siteId, "Xmlns", CurrentSiteValue.Xmlns);
+                _ini.WriteValue(_siteId, IniKeyValue.Xmlns, CurrentSiteValue.Xmlns);
                 // Only the checkbox state is saved to the file; LastmodFormat is set from it here,
                 // with time and zone offset when checked, date only otherwise.
                 if (checkIncludeTime.Checked)
                 {
-                    CurrentSiteValue.LastmodFormat = "yyyy-MM-ddTHH:mm:sszzz";
+                    CurrentSiteValue.LastmodFormat = LastmodFormatValue.yyyyMMddTHHmmsszzz;
                 }
                 else
                 {
-                    CurrentSiteValue.LastmodFormat = "yyyy-MM-dd";
+                    CurrentSiteValue.LastmodFormat = LastmodFormatValue.yyyyMMdd;
                 }
-                _ini.WriteValue(_siteId, "IncludeTime", checkIncludeTime.Checked.ToString());
+                _ini.WriteValue(_siteId, IniKeyValue.IncludeTime, checkIncludeTime.Checked.ToString());
 
                 CurrentSiteValue.DefaultChangefreq = comboDefaultChangefreq.Text;
-                _ini.WriteValue(_siteId, "DefaultChangefreq", CurrentSiteValue.DefaultChangefreq);
+                _ini.WriteValue(_siteId, IniKeyValue.DefaultChangefreq, CurrentSiteValue.DefaultChangefreq);
                 CurrentSiteValue.DefaultPriority = comboDefaultPriority.Text;
-                _ini.WriteValue(_siteId, "DefaultPriority", CurrentSiteValue.DefaultPriority);
+                _ini.WriteValue(_siteId, IniKeyValue.DefaultPriority, CurrentSiteValue.DefaultPriority);
 
                 CurrentSiteValue.SitemapUrl = textSitemapUrl.Text;
-                _ini.WriteValue(_siteId, "SitemapUrl", CurrentSiteValue.SitemapUrl);
+                _ini.WriteValue(_siteId, IniKeyValue.SitemapUrl, CurrentSiteValue.SitemapUrl);
                 CurrentSiteValue.UseSitemapValue = checkUseSitemapValue.Checked;
-                _ini.WriteValue(_siteId, "UseSitemapValue", CurrentSiteValue.UseSitemapValue.ToString());
+                _ini.WriteValue(_siteId, IniKeyValue.UseSitemapValue, CurrentSiteValue.UseSitemapValue.ToString());
 
                 CurrentSiteValue.SitemapLocalDirectory = textSitemapLocalDirectory.Text;
-                _ini.WriteValue(_siteId, "SitemapLocalDirectory", CurrentSiteValue.SitemapLocalDirectory);
+                _ini.WriteValue(_siteId, IniKeyValue.SitemapLocalDirectory, CurrentSiteValue.SitemapLocalDirectory);
 
                 CurrentSiteValue.OutputLastmod = checkOutputLastmod.Checked;
-                _ini.WriteValue(_siteId, "OutputLastmod", CurrentSiteValue.OutputLastmod.ToString());
+                _ini.WriteValue(_siteId, IniKeyValue.OutputLastmod, CurrentSiteValue.OutputLastmod.ToString());
                 CurrentSiteValue.OutputChangefreq = checkOutputChangefreq.Checked;
-                _ini.WriteValue(_siteId, "OutputChangefreq", CurrentSiteValue.OutputChangefreq.ToString());
+                _ini.WriteValue(_siteId, IniKeyValue.OutputChangefreq, CurrentSiteValue.OutputChangefreq.ToString());
                 CurrentSiteValue.OutputPriority = checkOutputPriority.Checked;
-                _ini.WriteValue(_siteId, "OutputPriority", CurrentSiteValue.OutputPriority.ToString());
+                _ini.WriteValue(_siteId, IniKeyValue.OutputPriority, CurrentSiteValue.OutputPriority.ToString());
             }
         }
 
@@ -700,18 +700,18 @@ namespace SLMgr
         /// </summary>
         private void buttonInitialize_Click(object sender, EventArgs e)
         {
-            string str = "現在のサイトの設定を初期化してもいいですか。    ";
-            DialogResult result = MessageBox.Show(str, "確認", MessageBoxButtons.YesNo, MessageBoxIcon.Asterisk);
+            string message = "現在のサイトの設定を初期化してもいいですか。    ";
+            DialogResult result = MessageBox.Show(message, "確認", MessageBoxButtons.YesNo, MessageBoxIcon.Asterisk);
             if (DialogResult.Yes == result)
             {
                 textTopPageUrl.Text = "";
-                textTargetExtensions.Text = "html htm shtml shtm text txt asp aspx";
+                textTargetExtensions.Text = CurrentSiteValue.TargetExtensionsDefaultValue;
                 checkIncludeEndsWithSlash.Checked = true;
                 checkWithoutExternalStatus.Checked = false;
 
-                textXmlns.Text = "http://www.sitemaps.org/schemas/sitemap/0.9";
+                textXmlns.Text = CurrentSiteValue.XmlnsDefaultValue;
                 checkIncludeTime.Checked = false;
-                comboDefaultChangefreq.Text = "monthly";
+                comboDefaultChangefreq.Text = ChangefreqValue.Monthly;
                 comboDefaultPriority.Text = "0.5";
 
                 textSitemapUrl.Text = "";

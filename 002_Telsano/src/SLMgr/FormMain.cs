@@ -90,12 +90,12 @@ namespace SLMgr
 		{
 			string applicationName = Application.ProductName;
 			switch (AppInfo.AppValue.Edition) {
-			case "Light Edition":
+			case AppInfo.AppEdition.LightEdition:
 				this.listSitemap.HeaderStyle = ColumnHeaderStyle.Nonclickable;
 				this.listInternal.HeaderStyle = ColumnHeaderStyle.Nonclickable;
 				this.listExternal.HeaderStyle = ColumnHeaderStyle.Nonclickable;
 				break;
-			case "Standard Edition":
+			case AppInfo.AppEdition.StandardEdition:
 				break;
 			default:
 				break;
@@ -108,7 +108,7 @@ namespace SLMgr
 
 			for (int i = 0; i < SITE_COUNT; i++) {
 				string siteId = getSiteId(i);
-				this.comboSiteName.Items.Add(_ini.GetValue(siteId, "SiteName", "Site " + siteId));
+				this.comboSiteName.Items.Add(_ini.GetValue(siteId, IniKeyValue.SiteName, "Site " + siteId));
 			}
 
 			try {
@@ -116,11 +116,11 @@ namespace SLMgr
 				// setting after it, which then keeps its designer default.
 				this.menuToolWithoutProxy.Checked = Boolean.Parse(_ini.GetValue(applicationName, "menuToolWithoutProxy", true.ToString()));
 				this.comboSiteName.SelectedIndex = Int32.Parse(_ini.GetValue(applicationName, "comboSiteNameSelectedIndex", "0"));
-				this.listSitemap.Columns[0].Width = Int32.Parse(_ini.GetValue(applicationName, "listSitemap0", "300"));
-				this.listSitemap.Columns[1].Width = Int32.Parse(_ini.GetValue(applicationName, "listSitemap1", "80"));
-				this.listSitemap.Columns[2].Width = Int32.Parse(_ini.GetValue(applicationName, "listSitemap2", "60"));
-				this.listSitemap.Columns[3].Width = Int32.Parse(_ini.GetValue(applicationName, "listSitemap3", "60"));
-				this.listSitemap.Columns[4].Width = Int32.Parse(_ini.GetValue(applicationName, "listSitemap4", "200"));
+				this.listSitemap.Columns[sitemapListColumnIndex.loc].Width = Int32.Parse(_ini.GetValue(applicationName, "listSitemap0", "300"));
+				this.listSitemap.Columns[sitemapListColumnIndex.lastmod].Width = Int32.Parse(_ini.GetValue(applicationName, "listSitemap1", "80"));
+				this.listSitemap.Columns[sitemapListColumnIndex.changefreq].Width = Int32.Parse(_ini.GetValue(applicationName, "listSitemap2", "60"));
+				this.listSitemap.Columns[sitemapListColumnIndex.priority].Width = Int32.Parse(_ini.GetValue(applicationName, "listSitemap3", "60"));
+				this.listSitemap.Columns[sitemapListColumnIndex.title].Width = Int32.Parse(_ini.GetValue(applicationName, "listSitemap4", "200"));
 				this.listInternal.Columns[0].Width = Int32.Parse(_ini.GetValue(applicationName, "listInternal0", "300"));
 				this.listInternal.Columns[1].Width = Int32.Parse(_ini.GetValue(applicationName, "listInternal1", "300"));
 				this.listInternal.Columns[2].Width = Int32.Parse(_ini.GetValue(applicationName, "listInternal2", "100"));
@@ -153,11 +153,11 @@ namespace SLMgr
 
 			_ini.WriteValue(Application.ProductName, "menuToolWithoutProxy", this.menuToolWithoutProxy.Checked.ToString());
 			_ini.WriteValue(Application.ProductName, "comboSiteNameSelectedIndex", this.comboSiteName.SelectedIndex.ToString());
-			_ini.WriteValue(Application.ProductName, "listSitemap0", this.listSitemap.Columns[0].Width.ToString());
-			_ini.WriteValue(Application.ProductName, "listSitemap1", this.listSitemap.Columns[1].Width.ToString());
-			_ini.WriteValue(Application.ProductName, "listSitemap2", this.listSitemap.Columns[2].Width.ToString());
-			_ini.WriteValue(Application.ProductName, "listSitemap3", this.listSitemap.Columns[3].Width.ToString());
-			_ini.WriteValue(Application.ProductName, "listSitemap4", this.listSitemap.Columns[4].Width.ToString());
+			_ini.WriteValue(Application.ProductName, "listSitemap0", this.listSitemap.Columns[sitemapListColumnIndex.loc].Width.ToString());
+			_ini.WriteValue(Application.ProductName, "listSitemap1", this.listSitemap.Columns[sitemapListColumnIndex.lastmod].Width.ToString());
+			_ini.WriteValue(Application.ProductName, "listSitemap2", this.listSitemap.Columns[sitemapListColumnIndex.changefreq].Width.ToString());
+			_ini.WriteValue(Application.ProductName, "listSitemap3", this.listSitemap.Columns[sitemapListColumnIndex.priority].Width.ToString());
+			_ini.WriteValue(Application.ProductName, "listSitemap4", this.listSitemap.Columns[sitemapListColumnIndex.title].Width.ToString());
 			_ini.WriteValue(Application.ProductName, "listInternal0", this.listInternal.Columns[0].Width.ToString());
 			_ini.WriteValue(Application.ProductName, "listInternal1", this.listInternal.Columns[1].Width.ToString());
 			_ini.WriteValue(Application.ProductName, "listInternal2", this.listInternal.Columns[2].Width.ToString());
@@ -262,7 +262,7 @@ namespace SLMgr
 			// The Light Edition limit is checked before the empty-list case, so with 51 or more
 			// rows the save stops there. With exactly 50 rows it passes, since the test is
 			// strictly greater than.
-			if (AppInfo.AppValue.Edition == "Light Edition" &&
+			if (AppInfo.AppValue.Edition == AppInfo.AppEdition.LightEdition &&
 					LE_MAX_PAGE_COUNT < this.listSitemap.Items.Count) {
 				message = "Light Edition で出力できるページ数を超えています。    ";
 				MessageBox.Show(message, "確認", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
@@ -311,15 +311,15 @@ namespace SLMgr
 					// written.
 					foreach (ListViewItem item in this.listSitemap.Items) {
 						xw.WriteStartElement(sitemapNodeName.Url);
-						xw.WriteElementString(sitemapNodeName.Loc, item.SubItems[0].Text);
+						xw.WriteElementString(sitemapNodeName.Loc, item.SubItems[sitemapListColumnIndex.loc].Text);
 						if (CurrentSiteValue.OutputLastmod) {
-							xw.WriteElementString(sitemapNodeName.Lastmod, item.SubItems[1].Text);
+							xw.WriteElementString(sitemapNodeName.Lastmod, item.SubItems[sitemapListColumnIndex.lastmod].Text);
 						}
 						if (CurrentSiteValue.OutputChangefreq) {
-							xw.WriteElementString(sitemapNodeName.Changefreq, item.SubItems[2].Text);
+							xw.WriteElementString(sitemapNodeName.Changefreq, item.SubItems[sitemapListColumnIndex.changefreq].Text);
 						}
 						if (CurrentSiteValue.OutputPriority) {
-							xw.WriteElementString(sitemapNodeName.Priority, item.SubItems[3].Text);
+							xw.WriteElementString(sitemapNodeName.Priority, item.SubItems[sitemapListColumnIndex.priority].Text);
 						}
 						xw.WriteEndElement();
 					}
@@ -367,7 +367,7 @@ namespace SLMgr
 				// Writes one loc per line in display order, using the system default ANSI encoding
 				// rather than UTF-8.
 				foreach (ListViewItem item in this.listSitemap.Items) {
-					sb.AppendLine(item.SubItems[0].Text);
+					sb.AppendLine(item.SubItems[sitemapListColumnIndex.loc].Text);
 				}
 
 				if (!AwFileProcessing.WriteText(fileName, Encoding.Default, sb.ToString())) {
@@ -621,18 +621,18 @@ namespace SLMgr
 			// selection.
 			if (this.listSitemap.SelectedItems != null) {
 				foreach (ListViewItem selected in this.listSitemap.SelectedItems) {
-					selected.SubItems[2].Text = changefreq;
+					selected.SubItems[sitemapListColumnIndex.changefreq].Text = changefreq;
 				}
 			}
 		}
 		private void cmenuSmPriority_Click(object sender, EventArgs e)
 		{
 			ToolStripItem item = (ToolStripItem)sender;
-			// The Tag holds the priority string, which is written into column 3.
-			string changefreq = (string)item.Tag;
+			// The Tag holds the priority string, which is written into the priority column.
+			string priority = (string)item.Tag;
 			if (this.listSitemap.SelectedItems != null) {
 				foreach (ListViewItem selected in this.listSitemap.SelectedItems) {
-					selected.SubItems[3].Text = changefreq;
+					selected.SubItems[sitemapListColumnIndex.priority].Text = priority;
 				}
 			}
 		}
@@ -667,7 +667,7 @@ namespace SLMgr
 			// If there is no selection or the URL cannot be launched, the exception is swallowed,
 			// so double-clicking an empty area does nothing.
 			try {
-				string url = this.listSitemap.SelectedItems[0].SubItems[0].Text;
+				string url = this.listSitemap.SelectedItems[0].SubItems[sitemapListColumnIndex.loc].Text;
 				System.Diagnostics.Process.Start(url);
 			}
 			catch {
@@ -833,44 +833,44 @@ namespace SLMgr
 		{
 			string siteId = getSiteId(this.comboSiteName.SelectedIndex);
 
-			CurrentSiteValue.SiteName = _ini.GetValue(siteId, "SiteName", this.comboSiteName.Text);
-			CurrentSiteValue.TopPageUrl = _ini.GetValue(siteId, "TopPageUrl", "");
+			CurrentSiteValue.SiteName = _ini.GetValue(siteId, IniKeyValue.SiteName, this.comboSiteName.Text);
+			CurrentSiteValue.TopPageUrl = _ini.GetValue(siteId, IniKeyValue.TopPageUrl, "");
 			// The default list of extensions is used only when the key is absent. A stored empty
 			// value turns off extension filtering in menuToolCollect.
-			CurrentSiteValue.TargetExtensions = _ini.GetValue(siteId, "TargetExtensions", "html htm shtml shtm text txt asp aspx").Trim();
+			CurrentSiteValue.TargetExtensions = _ini.GetValue(siteId, IniKeyValue.TargetExtensions, CurrentSiteValue.TargetExtensionsDefaultValue).Trim();
 			try {
-				CurrentSiteValue.IncludeEndsWithSlash = Boolean.Parse(_ini.GetValue(siteId, "IncludeEndsWithSlash", true.ToString()));
-				CurrentSiteValue.IncludeExternalDetailed = Boolean.Parse(_ini.GetValue(siteId, "IncludeExternalDetailed", true.ToString()));
+				CurrentSiteValue.IncludeEndsWithSlash = Boolean.Parse(_ini.GetValue(siteId, IniKeyValue.IncludeEndsWithSlash, true.ToString()));
+				CurrentSiteValue.IncludeExternalDetailed = Boolean.Parse(_ini.GetValue(siteId, IniKeyValue.IncludeExternalDetailed, true.ToString()));
 			}
 			catch {
 			}
-			CurrentSiteValue.Xmlns = _ini.GetValue(siteId, "Xmlns", "http://www.sitemaps.org/schemas/sitemap/0.9");
-			CurrentSiteValue.LastmodFormat = "yyyy-MM-dd";
+			CurrentSiteValue.Xmlns = _ini.GetValue(siteId, IniKeyValue.Xmlns, CurrentSiteValue.XmlnsDefaultValue);
+			CurrentSiteValue.LastmodFormat = LastmodFormatValue.yyyyMMdd;
 			try {
 				// The INI key "IncludeTime" switches lastmod from a date-only format to a W3C
 				// datetime with an offset. For example, the output becomes
 				// "2020-01-02T03:04:05+09:00" instead of "2020-01-02".
-				bool w3cComplianceFormat = Boolean.Parse(_ini.GetValue(siteId, "IncludeTime", false.ToString()));
+				bool w3cComplianceFormat = Boolean.Parse(_ini.GetValue(siteId, IniKeyValue.IncludeTime, false.ToString()));
 				if (w3cComplianceFormat) {
-					CurrentSiteValue.LastmodFormat = "yyyy-MM-ddTHH:mm:sszzz";
+					CurrentSiteValue.LastmodFormat = LastmodFormatValue.yyyyMMddTHHmmsszzz;
 				}
 			}
 			catch {
 			}
-			CurrentSiteValue.DefaultChangefreq = _ini.GetValue(siteId, "DefaultChangefreq", "monthly");
-			CurrentSiteValue.DefaultPriority = _ini.GetValue(siteId, "DefaultPriority", "0.5");
-			CurrentSiteValue.SitemapUrl = _ini.GetValue(siteId, "SitemapUrl", "");
+			CurrentSiteValue.DefaultChangefreq = _ini.GetValue(siteId, IniKeyValue.DefaultChangefreq, ChangefreqValue.Monthly);
+			CurrentSiteValue.DefaultPriority = _ini.GetValue(siteId, IniKeyValue.DefaultPriority, "0.5");
+			CurrentSiteValue.SitemapUrl = _ini.GetValue(siteId, IniKeyValue.SitemapUrl, "");
 			try {
-				CurrentSiteValue.UseSitemapValue = Boolean.Parse(_ini.GetValue(siteId, "UseSitemapValue", true.ToString()));
+				CurrentSiteValue.UseSitemapValue = Boolean.Parse(_ini.GetValue(siteId, IniKeyValue.UseSitemapValue, true.ToString()));
 			}
 			catch {
 			}
-			CurrentSiteValue.SitemapLocalDirectory = _ini.GetValue(siteId, "SitemapLocalDirectory", "");
+			CurrentSiteValue.SitemapLocalDirectory = _ini.GetValue(siteId, IniKeyValue.SitemapLocalDirectory, "");
 
 			try {
-				CurrentSiteValue.OutputLastmod = Boolean.Parse(_ini.GetValue(siteId, "OutputLastmod", true.ToString()));
-				CurrentSiteValue.OutputChangefreq = Boolean.Parse(_ini.GetValue(siteId, "OutputChangefreq", true.ToString()));
-				CurrentSiteValue.OutputPriority = Boolean.Parse(_ini.GetValue(siteId, "OutputPriority", true.ToString()));
+				CurrentSiteValue.OutputLastmod = Boolean.Parse(_ini.GetValue(siteId, IniKeyValue.OutputLastmod, true.ToString()));
+				CurrentSiteValue.OutputChangefreq = Boolean.Parse(_ini.GetValue(siteId, IniKeyValue.OutputChangefreq, true.ToString()));
+				CurrentSiteValue.OutputPriority = Boolean.Parse(_ini.GetValue(siteId, IniKeyValue.OutputPriority, true.ToString()));
 			}
 			catch {
 			}
@@ -897,8 +897,8 @@ namespace SLMgr
 					res = (HttpWebResponse)req.GetResponse();
 					if (res != null && res.StatusCode == HttpStatusCode.OK) {
 						Stream resStream = res.GetResponseStream();
-						StreamReader grbSr = new StreamReader(resStream, Encoding.UTF8);
-						string resultText = grbSr.ReadToEnd();
+						StreamReader resReader = new StreamReader(resStream, Encoding.UTF8);
+						string resultText = resReader.ReadToEnd();
 						// With the resolver cleared, no external DTDs or entities are fetched
 						// while parsing.
 						_existingSitemap.XmlResolver = null;
@@ -911,8 +911,8 @@ namespace SLMgr
 						_existingSitemapNsmgr = new XmlNamespaceManager(_existingSitemap.NameTable);
 						_existingSitemapNsmgr.AddNamespace(_existingSitemapNsPrefix, rootNode.NamespaceURI);
 
-						grbSr.Close();
-						grbSr = null;
+						resReader.Close();
+						resReader = null;
 						resStream.Close();
 						resStream = null;
 					}
@@ -963,13 +963,13 @@ namespace SLMgr
 			// is no match in the existing sitemap, falls back to the site default. The check is
 			// case-sensitive, so "Daily" is also replaced.
 			switch (psData.Changefreq) {
-			case "always":
-			case "hourly":
-			case "daily":
-			case "weekly":
-			case "monthly":
-			case "yearly":
-			case "never":
+			case ChangefreqValue.Always:
+			case ChangefreqValue.Hourly:
+			case ChangefreqValue.Daily:
+			case ChangefreqValue.Weekly:
+			case ChangefreqValue.Monthly:
+			case ChangefreqValue.Yearly:
+			case ChangefreqValue.Never:
 				break;
 			default:
 				psData.Changefreq = CurrentSiteValue.DefaultChangefreq;
