@@ -13,7 +13,7 @@ using Xunit;
 
 [assembly: CollectionBehavior(DisableTestParallelization = true)]
 
-/// <summary>Jobs 1-13 of the C# Sitemap Link Manager, through FormMain as Program creates it.</summary>
+/// <summary>The C# Sitemap Link Manager, through FormMain as Program creates it.</summary>
 public class FormMainTests : IDisposable
 {
     const string Product = "Sitemap Link Manager";

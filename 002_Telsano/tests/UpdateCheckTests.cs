@@ -4,7 +4,7 @@ using Telsano.AppCommon;
 using TestSupport;
 using Xunit;
 
-/// <summary>Help > update check (job 12) through the C# AwUpdateCheck that FormMain creates.</summary>
+/// <summary>Help > update check through the C# AwUpdateCheck that FormMain creates.</summary>
 public class UpdateCheckTests
 {
     public static string UpdateInfo(string version)

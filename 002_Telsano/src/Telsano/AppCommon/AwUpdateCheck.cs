@@ -95,7 +95,7 @@ namespace Telsano.AppCommon
 								break;
 
 							case nodeName.Version:
-								updateInfo 	.Version 	= nodeChild.InnerText;
+								updateInfo.Version = nodeChild.InnerText;
 								break;
 
 							case nodeName.Url:
@@ -198,7 +198,7 @@ namespace Telsano.AppCommon
 					response 				= (HttpWebResponse)request.GetResponse();
 					if ((response != null) && (response.StatusCode == HttpStatusCode.OK))
 					{
-						//器をを取得
+						//器を取得
 						Stream responseStream	= response.GetResponseStream();
 						//器を文字列として読み込む
 						StreamReader streamReader = new StreamReader(responseStream, this._dataFileEncoding);
@@ -211,7 +211,7 @@ namespace Telsano.AppCommon
 						//Xmlドキュメントからルートエレメントを取得する
 						System.Xml.XmlNode rootElm 
 							= this._dataFileXmlDocument.SelectSingleNode("//*");
-						//_XmlドキュメントからルートエレメントのNamespaceURIを取得する
+						//XmlドキュメントからルートエレメントのNamespaceURIを取得する
 						this._dataFileNsmgr	= new XmlNamespaceManager(this._dataFileXmlDocument.NameTable);
 						this._dataFileNsmgr.AddNamespace(this._dataFileNsPrefix, rootElm.NamespaceURI);
 

@@ -20,13 +20,13 @@ namespace Telsano.Utility
         /// trip.
         /// </summary>
         [DllImport("kernel32.dll", EntryPoint = "GetPrivateProfileString", CharSet = CharSet.Ansi)]
-        private static extern int _GetPrivateProfileString(
+        private static extern int apiGetPrivateProfileString(
             string lpAppName, string lpKeyName, string lpDefault,
             StringBuilder lpReturnedString, int nSize,
             string lpFileName);
 
         [DllImport("kernel32.dll", EntryPoint = "WritePrivateProfileString", CharSet = CharSet.Ansi)]
-        private static extern int _WritePrivateProfileString(
+        private static extern int apiWritePrivateProfileString(
             string lpAppName, string lpKeyName, string lpString, string lpFileName);
 
         /// <summary>
@@ -56,9 +56,9 @@ namespace Telsano.Utility
         public string GetValue(string section, string key, string defaultValue)
         {
             // Values longer than 255 characters are truncated to fit the 256-character buffer.
-            StringBuilder kvs = new StringBuilder(256);
-            _GetPrivateProfileString(section, key, defaultValue, kvs, 256, _fileName);
-            return kvs.ToString();
+            StringBuilder returnedString = new StringBuilder(256);
+            apiGetPrivateProfileString(section, key, defaultValue, returnedString, 256, _fileName);
+            return returnedString.ToString();
         }
 
         /// <summary>
@@ -73,11 +73,11 @@ namespace Telsano.Utility
             // leading and trailing spaces are never stored.
             if (value == "")
             {
-                _WritePrivateProfileString(section, key, "", _fileName);
+                apiWritePrivateProfileString(section, key, "", _fileName);
                 return;
             }
             value = value.Trim();
-            _WritePrivateProfileString(section, key, value, _fileName);
+            apiWritePrivateProfileString(section, key, value, _fileName);
         }
     }
 }

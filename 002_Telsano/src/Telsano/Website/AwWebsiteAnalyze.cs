@@ -314,16 +314,14 @@ namespace Telsano.Website
 			string urlList = "";
 
 			// リンク部分を取得（file.html#link2 はすべてfile.htmlと判定されて重複が生じる）
-			string pattern1	= @"(?i)(?<=<.*?a\s+href\s*=\s*)[\x22]?\s*\S+?\s*[\x22]?(?=(\s+\S+?)*?>)";
-			MatchCollection matches = Regex.Matches(pageText, pattern1);
+			string pattern	= @"(?i)(?<=<.*?a\s+href\s*=\s*)[\x22]?\s*\S+?\s*[\x22]?(?=(\s+\S+?)*?>)";
+			MatchCollection matches = Regex.Matches(pageText, pattern);
 
 			// リンク部分からURL部分を取り出して相対参照などを変換
 			foreach (Match match in matches)
 			{
-				string str = match.Value;
-				string linkUrlString = str.Trim(new char[]{'"'}).Trim();
-				Uri refUri;
-				refUri = new Uri(url);
+				string linkUrlString = match.Value.Trim(new char[]{'"'}).Trim();
+				Uri refUri = new Uri(url);
 				// 有効なURLにならないリンクは飛ばす
 				Uri linkUri;
 				if (!Uri.TryCreate(refUri, linkUrlString, out linkUri)) continue;
