@@ -28,34 +28,34 @@ Partial Public Class FormDlgSetup
 #Region "■イベント"
     Private Sub FormDlgSetup_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        Me.textTopPageUrl.Text = _ini.GetValue(_siteId, "TopPageUrl", "")
-        Me.textTargetExtensions.Text = _ini.GetValue(_siteId, "TargetExtensions", "html htm shtml shtm text txt asp aspx")
+        Me.textTopPageUrl.Text = _ini.GetValue(_siteId, IniKeyValue.TopPageUrl, "")
+        Me.textTargetExtensions.Text = _ini.GetValue(_siteId, IniKeyValue.TargetExtensions, CurrentSiteValue.TargetExtensionsDefaultValue)
         Try
             ' Boolean.Parse accepts only "True" or "False" (any case). Anything else throws, and
             ' the empty Catch keeps the designer's checked state.
-            Me.checkIncludeEndsWithSlash.Checked = Boolean.Parse(_ini.GetValue(_siteId, "IncludeEndsWithSlash", Boolean.TrueString))
+            Me.checkIncludeEndsWithSlash.Checked = Boolean.Parse(_ini.GetValue(_siteId, IniKeyValue.IncludeEndsWithSlash, Boolean.TrueString))
             ' The checkbox means the opposite of the INI key, so the stored value is negated. If
             ' the IncludeEndsWithSlash line above throws, this line is skipped and the designer
             ' default stays.
-            Me.checkWithoutExternalStatus.Checked = Not Boolean.Parse(_ini.GetValue(_siteId, "IncludeExternalDetailed", Boolean.TrueString))
+            Me.checkWithoutExternalStatus.Checked = Not Boolean.Parse(_ini.GetValue(_siteId, IniKeyValue.IncludeExternalDetailed, Boolean.TrueString))
         Catch
         End Try
-        Me.textXmlns.Text = _ini.GetValue(_siteId, "Xmlns", "http://www.sitemaps.org/schemas/sitemap/0.9")
+        Me.textXmlns.Text = _ini.GetValue(_siteId, IniKeyValue.Xmlns, CurrentSiteValue.XmlnsDefaultValue)
         Try
-            Me.checkIncludeTime.Checked = Boolean.Parse(_ini.GetValue(_siteId, "IncludeTime", Boolean.FalseString))
+            Me.checkIncludeTime.Checked = Boolean.Parse(_ini.GetValue(_siteId, IniKeyValue.IncludeTime, Boolean.FalseString))
         Catch
         End Try
-        Me.comboDefaultChangefreq.Items.Add("always")
-        Me.comboDefaultChangefreq.Items.Add("hourly")
-        Me.comboDefaultChangefreq.Items.Add("daily")
-        Me.comboDefaultChangefreq.Items.Add("weekly")
-        Me.comboDefaultChangefreq.Items.Add("monthly")
-        Me.comboDefaultChangefreq.Items.Add("yearly")
-        Me.comboDefaultChangefreq.Items.Add("never")
+        Me.comboDefaultChangefreq.Items.Add(ChangefreqValue.Always)
+        Me.comboDefaultChangefreq.Items.Add(ChangefreqValue.Hourly)
+        Me.comboDefaultChangefreq.Items.Add(ChangefreqValue.Daily)
+        Me.comboDefaultChangefreq.Items.Add(ChangefreqValue.Weekly)
+        Me.comboDefaultChangefreq.Items.Add(ChangefreqValue.Monthly)
+        Me.comboDefaultChangefreq.Items.Add(ChangefreqValue.Yearly)
+        Me.comboDefaultChangefreq.Items.Add(ChangefreqValue.Never)
         ' The item list must be filled first. With DropDownList, text that matches no item leaves
         ' Text empty, and the next line catches that.
-        Me.comboDefaultChangefreq.Text = _ini.GetValue(_siteId, "DefaultChangefreq", "monthly")
-        If Me.comboDefaultChangefreq.Text = "" Then Me.comboDefaultChangefreq.Text = "monthly"
+        Me.comboDefaultChangefreq.Text = _ini.GetValue(_siteId, IniKeyValue.DefaultChangefreq, ChangefreqValue.Monthly)
+        If Me.comboDefaultChangefreq.Text = "" Then Me.comboDefaultChangefreq.Text = ChangefreqValue.Monthly
 
         Me.comboDefaultPriority.Items.Add("1.0")
         Me.comboDefaultPriority.Items.Add("0.9")
@@ -70,21 +70,21 @@ Partial Public Class FormDlgSetup
         Me.comboDefaultPriority.Items.Add("0.0")
         ' Same rule as the change frequency combo: a stored value outside the list falls back to
         ' "0.5".
-        Me.comboDefaultPriority.Text = _ini.GetValue(_siteId, "DefaultPriority", "0.5")
+        Me.comboDefaultPriority.Text = _ini.GetValue(_siteId, IniKeyValue.DefaultPriority, "0.5")
         If Me.comboDefaultPriority.Text = "" Then Me.comboDefaultPriority.Text = "0.5"
-        Me.textSitemapUrl.Text = _ini.GetValue(_siteId, "SitemapUrl", "")
+        Me.textSitemapUrl.Text = _ini.GetValue(_siteId, IniKeyValue.SitemapUrl, "")
         Try
-            Me.checkUseSitemapValue.Checked = Boolean.Parse(_ini.GetValue(_siteId, "UseSitemapValue", Boolean.TrueString))
+            Me.checkUseSitemapValue.Checked = Boolean.Parse(_ini.GetValue(_siteId, IniKeyValue.UseSitemapValue, Boolean.TrueString))
         Catch
         End Try
 
-        Me.textSitemapLocalDirectory.Text = _ini.GetValue(_siteId, "SitemapLocalDirectory", "")
+        Me.textSitemapLocalDirectory.Text = _ini.GetValue(_siteId, IniKeyValue.SitemapLocalDirectory, "")
         ' One unparsable value here skips the checkboxes after it, which keep their designer
         ' defaults.
         Try
-            Me.checkOutputLastmod.Checked = Boolean.Parse(_ini.GetValue(_siteId, "OutputLastmod", Boolean.TrueString))
-            Me.checkOutputChangefreq.Checked = Boolean.Parse(_ini.GetValue(_siteId, "OutputChangefreq", Boolean.TrueString))
-            Me.checkOutputPriority.Checked = Boolean.Parse(_ini.GetValue(_siteId, "OutputPriority", Boolean.TrueString))
+            Me.checkOutputLastmod.Checked = Boolean.Parse(_ini.GetValue(_siteId, IniKeyValue.OutputLastmod, Boolean.TrueString))
+            Me.checkOutputChangefreq.Checked = Boolean.Parse(_ini.GetValue(_siteId, IniKeyValue.OutputChangefreq, Boolean.TrueString))
+            Me.checkOutputPriority.Checked = Boolean.Parse(_ini.GetValue(_siteId, IniKeyValue.OutputPriority, Boolean.TrueString))
         Catch
         End Try
     End Sub
@@ -96,10 +96,10 @@ Partial Public Class FormDlgSetup
             ' The site name is written here but not read back in FormDlgSetup_Load; it comes from
             ' the constructor.
             CurrentSiteValue.SiteName = Me.textSiteName.Text
-            _ini.WriteValue(_siteId, "SiteName", CurrentSiteValue.SiteName)
+            _ini.WriteValue(_siteId, IniKeyValue.SiteName, CurrentSiteValue.SiteName)
 
             CurrentSiteValue.TopPageUrl = Me.textTopPageUrl.Text
-            _ini.WriteValue(_siteId, "TopPageUrl", CurrentSiteValue.TopPageUrl)
+            _ini.WriteValue(_siteId, IniKeyValue.TopPageUrl, CurrentSiteValue.TopPageUrl)
 
             ' Keeps only runs of letters and digits, joined by single spaces, with case unchanged.
             ' For example ".html, HTM;php" is saved as "html HTM php". Input with no runs is saved
@@ -107,61 +107,61 @@ Partial Public Class FormDlgSetup
             Dim pattern As String = "(?i)[0-9a-z]+"
             Dim mc As MatchCollection = Regex.Matches(Me.textTargetExtensions.Text, pattern)
             If 0 < mc.Count Then
-                Dim temp As String = ""
+                Dim extensions As String = ""
                 Dim m As System.Text.RegularExpressions.Match
                 For Each m In mc
-                    temp += m.Value & " "
+                    extensions += m.Value & " "
                 Next
-                temp = temp.Trim()
+                extensions = extensions.Trim()
 
-                CurrentSiteValue.TargetExtensions = temp
+                CurrentSiteValue.TargetExtensions = extensions
             Else
                 CurrentSiteValue.TargetExtensions = ""
             End If
-            _ini.WriteValue(_siteId, "TargetExtensions", CurrentSiteValue.TargetExtensions)
+            _ini.WriteValue(_siteId, IniKeyValue.TargetExtensions, CurrentSiteValue.TargetExtensions)
 
             CurrentSiteValue.IncludeEndsWithSlash = Me.checkIncludeEndsWithSlash.Checked
-            _ini.WriteValue(_siteId, "IncludeEndsWithSlash", CurrentSiteValue.IncludeEndsWithSlash.ToString())
+            _ini.WriteValue(_siteId, IniKeyValue.IncludeEndsWithSlash, CurrentSiteValue.IncludeEndsWithSlash.ToString())
 
             ' Stored inverted, to match the load in FormDlgSetup_Load.
             CurrentSiteValue.IncludeExternalDetailed = Not Me.checkWithoutExternalStatus.Checked
-            _ini.WriteValue(_siteId, "IncludeExternalDetailed", CurrentSiteValue.IncludeExternalDetailed.ToString())
+            _ini.WriteValue(_siteId, IniKeyValue.IncludeExternalDetailed, CurrentSiteValue.IncludeExternalDetailed.ToString())
 
             CurrentSiteValue.Xmlns = Me.textXmlns.Text
-            _ini.WriteValue(_siteId, "Xmlns", CurrentSiteValue.Xmlns)
+            _ini.WriteValue(_siteId, IniKeyValue.Xmlns, CurrentSiteValue.Xmlns)
 
             ' Only the flag goes to the INI. The format is rebuilt from it, and zzz writes the
             ' offset, e.g. +09:00.
             If Me.checkIncludeTime.Checked Then
-                CurrentSiteValue.LastmodFormat = "yyyy-MM-ddTHH:mm:sszzz"
+                CurrentSiteValue.LastmodFormat = LastmodFormatValue.yyyyMMddTHHmmsszzz
             Else
-                CurrentSiteValue.LastmodFormat = "yyyy-MM-dd"
+                CurrentSiteValue.LastmodFormat = LastmodFormatValue.yyyyMMdd
             End If
-            _ini.WriteValue(_siteId, "IncludeTime", Me.checkIncludeTime.Checked.ToString())
+            _ini.WriteValue(_siteId, IniKeyValue.IncludeTime, Me.checkIncludeTime.Checked.ToString())
 
             CurrentSiteValue.DefaultChangefreq = Me.comboDefaultChangefreq.Text
-            _ini.WriteValue(_siteId, "DefaultChangefreq", CurrentSiteValue.DefaultChangefreq)
+            _ini.WriteValue(_siteId, IniKeyValue.DefaultChangefreq, CurrentSiteValue.DefaultChangefreq)
 
             CurrentSiteValue.DefaultPriority = Me.comboDefaultPriority.Text
-            _ini.WriteValue(_siteId, "DefaultPriority", CurrentSiteValue.DefaultPriority)
+            _ini.WriteValue(_siteId, IniKeyValue.DefaultPriority, CurrentSiteValue.DefaultPriority)
 
             CurrentSiteValue.SitemapUrl = Me.textSitemapUrl.Text
-            _ini.WriteValue(_siteId, "SitemapUrl", CurrentSiteValue.SitemapUrl)
+            _ini.WriteValue(_siteId, IniKeyValue.SitemapUrl, CurrentSiteValue.SitemapUrl)
 
             CurrentSiteValue.UseSitemapValue = Me.checkUseSitemapValue.Checked
-            _ini.WriteValue(_siteId, "UseSitemapValue", CurrentSiteValue.UseSitemapValue.ToString())
+            _ini.WriteValue(_siteId, IniKeyValue.UseSitemapValue, CurrentSiteValue.UseSitemapValue.ToString())
 
             CurrentSiteValue.SitemapLocalDirectory = Me.textSitemapLocalDirectory.Text
-            _ini.WriteValue(_siteId, "SitemapLocalDirectory", CurrentSiteValue.SitemapLocalDirectory)
+            _ini.WriteValue(_siteId, IniKeyValue.SitemapLocalDirectory, CurrentSiteValue.SitemapLocalDirectory)
 
             CurrentSiteValue.OutputLastmod = Me.checkOutputLastmod.Checked
-            _ini.WriteValue(_siteId, "OutputLastmod", CurrentSiteValue.OutputLastmod.ToString())
+            _ini.WriteValue(_siteId, IniKeyValue.OutputLastmod, CurrentSiteValue.OutputLastmod.ToString())
 
             CurrentSiteValue.OutputChangefreq = Me.checkOutputChangefreq.Checked
-            _ini.WriteValue(_siteId, "OutputChangefreq", CurrentSiteValue.OutputChangefreq.ToString())
+            _ini.WriteValue(_siteId, IniKeyValue.OutputChangefreq, CurrentSiteValue.OutputChangefreq.ToString())
 
             CurrentSiteValue.OutputPriority = Me.checkOutputPriority.Checked
-            _ini.WriteValue(_siteId, "OutputPriority", CurrentSiteValue.OutputPriority.ToString())
+            _ini.WriteValue(_siteId, IniKeyValue.OutputPriority, CurrentSiteValue.OutputPriority.ToString())
         End If
     End Sub
 
@@ -171,16 +171,16 @@ Partial Public Class FormDlgSetup
     ''' </summary>
     Private Sub buttonInitialize_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles buttonInitialize.Click
 
-        Dim text As String = "現在のサイトの設定を初期化してもいいですか。    "
-        Dim result As DialogResult = MessageBox.Show(text, "確認", MessageBoxButtons.YesNo, MessageBoxIcon.Information)
+        Dim message As String = "現在のサイトの設定を初期化してもいいですか。    "
+        Dim result As DialogResult = MessageBox.Show(message, "確認", MessageBoxButtons.YesNo, MessageBoxIcon.Information)
         If result = Windows.Forms.DialogResult.Yes Then
             Me.textTopPageUrl.Text = ""
-            Me.textTargetExtensions.Text = "html htm shtml shtm text txt asp aspx"
+            Me.textTargetExtensions.Text = CurrentSiteValue.TargetExtensionsDefaultValue
             Me.checkIncludeEndsWithSlash.Checked = True
             Me.checkWithoutExternalStatus.Checked = False
-            Me.textXmlns.Text = "http://www.sitemaps.org/schemas/sitemap/0.9"
+            Me.textXmlns.Text = CurrentSiteValue.XmlnsDefaultValue
             Me.checkIncludeTime.Checked = False
-            Me.comboDefaultChangefreq.Text = "monthly"
+            Me.comboDefaultChangefreq.Text = ChangefreqValue.Monthly
             Me.comboDefaultPriority.Text = "0.5"
             Me.textSitemapUrl.Text = ""
             Me.checkUseSitemapValue.Checked = True

@@ -140,13 +140,13 @@ Public Class FormMain
 
             ' Light Edition の場合
             ' 列ヘッダークリックのソートを無効化
-            Case "Light Edition"
+            Case AppInfo.AppEdition.LightEdition
                 ' Clicking a header cannot change the sort order in Light Edition.
                 listSitemap.HeaderStyle = ColumnHeaderStyle.Nonclickable
                 listInternal.HeaderStyle = ColumnHeaderStyle.Nonclickable
                 listExternal.HeaderStyle = ColumnHeaderStyle.Nonclickable
 
-            Case "Standard Edition"
+            Case AppInfo.AppEdition.StandardEdition
 
         End Select
 
@@ -163,12 +163,12 @@ Public Class FormMain
         For siteIndex = 0 To SITE_COUNT - 1
             siteId = getSiteId(siteIndex)
             ' Sections are named by getSiteId. An unnamed site shows as "Site 01" to "Site 10".
-            comboSiteName.Items.Add(_ini.GetValue(siteId, "SiteName", "Site " + siteId))
+            comboSiteName.Items.Add(_ini.GetValue(siteId, IniKeyValue.SiteName, "Site " + siteId))
         Next
 
         Try
             ' プロキシを使用しない
-            menuToolWithoutProxy.Checked = Boolean.Parse(_ini.GetValue(Application.ProductName, "menuToolWithoutProxy", [Boolean].TrueString))
+            menuToolWithoutProxy.Checked = Boolean.Parse(_ini.GetValue(Application.ProductName, "menuToolWithoutProxy", Boolean.TrueString))
 
             ' 選択されているサイト名
             comboSiteName.SelectedIndex = Integer.Parse(_ini.GetValue(Application.ProductName, "comboSiteNameSelectedIndex", "0"))
@@ -310,21 +310,21 @@ Public Class FormMain
                 Application.DoEvents()
 
                 ' urlノードの時
-                If "url" = reader.Name Then
+                If sitemapNodeName.Url = reader.Name Then
                     Dim pageRecord As sitemapPageData = New sitemapPageData
 
                     ' 子要素読込
                     Dim urlsreader As XmlReader = reader.ReadSubtree()
                     Do While urlsreader.Read()
                         Select Case urlsreader.Name
-                            Case "loc"
+                            Case sitemapNodeName.Loc
                                 ' ReadString returns the element's text content and moves past it.
                                 pageRecord.Loc = urlsreader.ReadString
-                            Case "lastmod"
+                            Case sitemapNodeName.Lastmod
                                 pageRecord.Lastmod = urlsreader.ReadString
-                            Case "changefreq"
+                            Case sitemapNodeName.Changefreq
                                 pageRecord.Changefreq = urlsreader.ReadString
-                            Case "priority"
+                            Case sitemapNodeName.Priority
                                 pageRecord.Priority = urlsreader.ReadString
                         End Select
                     Loop
@@ -380,7 +380,7 @@ Public Class FormMain
     Private Sub menuFileSave_Click(ByVal sender As Object, ByVal e As EventArgs) Handles menuFileSave.Click
 
         ' Light Edition の最大ページ数を超えた場合
-        If AppInfo.AppValue.Edition = "Light Edition" _
+        If AppInfo.AppValue.Edition = AppInfo.AppEdition.LightEdition _
                     AndAlso LE_MAX_PAGE_COUNT < listSitemap.Items.Count Then
 
             Dim MESSAGE As String = "Light Edition で出力できるページ数を超えています。    "
@@ -779,7 +779,7 @@ Public Class FormMain
         If Not menuToolWithoutProxy.Checked Then WebRequest.DefaultWebProxy = _proxy
 
         ' 待機カーソル
-        Me.Cursor = Cursors.[Default]
+        Me.Cursor = Cursors.Default
 
     End Sub
 
@@ -1267,59 +1267,59 @@ Public Class FormMain
         Dim siteId As String = getSiteId(comboSiteName.SelectedIndex)
 
         ' サイト名
-        CurrentSiteValue.SiteName = _ini.GetValue(siteId, "SiteName", comboSiteName.Text)
+        CurrentSiteValue.SiteName = _ini.GetValue(siteId, IniKeyValue.SiteName, comboSiteName.Text)
         ' トップページのURL
-        CurrentSiteValue.TopPageUrl = _ini.GetValue(siteId, "TopPageUrl", "")
+        CurrentSiteValue.TopPageUrl = _ini.GetValue(siteId, IniKeyValue.TopPageUrl, "")
         ' コレクト対象となる拡張子
-        CurrentSiteValue.TargetExtensions = _ini.GetValue(siteId, "TargetExtensions", "html htm shtml shtm text txt asp aspx").Trim()
+        CurrentSiteValue.TargetExtensions = _ini.GetValue(siteId, IniKeyValue.TargetExtensions, CurrentSiteValue.TargetExtensionsDefaultValue).Trim()
         ' コレクト対象項目
         Try
             ' スラッシュ付きの内部リンクをコレクトする
-            CurrentSiteValue.IncludeEndsWithSlash = [Boolean].Parse(_ini.GetValue(siteId, "IncludeEndsWithSlash", [Boolean].TrueString))
+            CurrentSiteValue.IncludeEndsWithSlash = Boolean.Parse(_ini.GetValue(siteId, IniKeyValue.IncludeEndsWithSlash, Boolean.TrueString))
             ' すべての外部リンクをコレクトする
-            CurrentSiteValue.IncludeExternalDetailed = [Boolean].Parse(_ini.GetValue(siteId, "IncludeExternalDetailed", [Boolean].TrueString))
+            CurrentSiteValue.IncludeExternalDetailed = Boolean.Parse(_ini.GetValue(siteId, IniKeyValue.IncludeExternalDetailed, Boolean.TrueString))
         Catch
             ' nop.
         End Try
         ' XML スキーマ定義の URL
-        CurrentSiteValue.Xmlns = _ini.GetValue(siteId, "Xmlns", "http://www.sitemaps.org/schemas/sitemap/0.9")
+        CurrentSiteValue.Xmlns = _ini.GetValue(siteId, IniKeyValue.Xmlns, CurrentSiteValue.XmlnsDefaultValue)
         ' 最終更新時刻をサイトマップに書き込む
-        Dim includeTime As [Boolean]
+        Dim includeTime As Boolean
         ' The date-only format is the default. An IncludeTime value that is missing, False or
         ' unparsable keeps it.
-        CurrentSiteValue.LastmodFormat = "yyyy-MM-dd"
+        CurrentSiteValue.LastmodFormat = LastmodFormatValue.yyyyMMdd
         Try
-            includeTime = [Boolean].Parse(_ini.GetValue(siteId, "IncludeTime", [Boolean].FalseString))
+            includeTime = Boolean.Parse(_ini.GetValue(siteId, IniKeyValue.IncludeTime, Boolean.FalseString))
             If includeTime Then
-                CurrentSiteValue.LastmodFormat = "yyyy-MM-ddTHH:mm:sszzz"
+                CurrentSiteValue.LastmodFormat = LastmodFormatValue.yyyyMMddTHHmmsszzz
             End If
         Catch
             ' nop.
         End Try
         ' サイトマップに記載があるが記載されていない場合に、デフォルトで書き込む頻度
-        CurrentSiteValue.DefaultChangefreq = _ini.GetValue(siteId, "DefaultChangefreq", "monthly")
+        CurrentSiteValue.DefaultChangefreq = _ini.GetValue(siteId, IniKeyValue.DefaultChangefreq, ChangefreqValue.Monthly)
         ' サイトマップに記載があるが記載されていない場合に、デフォルトで書き込む優先度
-        CurrentSiteValue.DefaultPriority = _ini.GetValue(siteId, "DefaultPriority", "0.5")
+        CurrentSiteValue.DefaultPriority = _ini.GetValue(siteId, IniKeyValue.DefaultPriority, "0.5")
         ' 既存のサイトマップのURL
-        CurrentSiteValue.SitemapUrl = _ini.GetValue(siteId, "SitemapUrl", "")
+        CurrentSiteValue.SitemapUrl = _ini.GetValue(siteId, IniKeyValue.SitemapUrl, "")
         ' 既存のサイトマップから登録内容を読み込む
         Try
             ' If parsing fails here, the property keeps whatever value it had before, possibly one
             ' from the previously selected site.
-            CurrentSiteValue.UseSitemapValue = [Boolean].Parse(_ini.GetValue(siteId, "UseSitemapValue", [Boolean].TrueString))
+            CurrentSiteValue.UseSitemapValue = Boolean.Parse(_ini.GetValue(siteId, IniKeyValue.UseSitemapValue, Boolean.TrueString))
         Catch
             ' nop.
         End Try
         ' 自身のパソコンにあるサイトマップのディレクトリパス
-        CurrentSiteValue.SitemapLocalDirectory = _ini.GetValue(siteId, "SitemapLocalDirectory", "")
+        CurrentSiteValue.SitemapLocalDirectory = _ini.GetValue(siteId, IniKeyValue.SitemapLocalDirectory, "")
         ' サイト出力データ項目
         Try
             ' Lastmod を出力する
-            CurrentSiteValue.OutputLastmod = [Boolean].Parse(_ini.GetValue(siteId, "OutputLastmod", [Boolean].TrueString))
+            CurrentSiteValue.OutputLastmod = Boolean.Parse(_ini.GetValue(siteId, IniKeyValue.OutputLastmod, Boolean.TrueString))
             ' Changefreq を出力する
-            CurrentSiteValue.OutputChangefreq = [Boolean].Parse(_ini.GetValue(siteId, "OutputChangefreq", [Boolean].TrueString))
+            CurrentSiteValue.OutputChangefreq = Boolean.Parse(_ini.GetValue(siteId, IniKeyValue.OutputChangefreq, Boolean.TrueString))
             ' Priority を出力する
-            CurrentSiteValue.OutputPriority = [Boolean].Parse(_ini.GetValue(siteId, "OutputPriority", [Boolean].TrueString))
+            CurrentSiteValue.OutputPriority = Boolean.Parse(_ini.GetValue(siteId, IniKeyValue.OutputPriority, Boolean.TrueString))
         Catch
             ' nop.
         End Try
@@ -1386,14 +1386,14 @@ Public Class FormMain
                     _existingSitemap.LoadXml(xmlString)
 
                     'ルート直下の1番目の要素を取得
-                    Dim child As XmlNode = _existingSitemap.SelectSingleNode("//*")
+                    Dim rootNode As XmlNode = _existingSitemap.SelectSingleNode("//*")
                     'xmlns=""属性のための NamespaceManager
                     _existingSitemapNsmgr = New XmlNamespaceManager(_existingSitemap.NameTable)
                     ' XPath 1.0 matches an unprefixed name only in no namespace. Binding the
                     ' root's namespace URI to the private prefix lets "//ns:loc" find loc under a
                     ' default xmlns. The prefix does not have to match anything written in the
                     ' document.
-                    _existingSitemapNsmgr.AddNamespace(_existingSitemapNsPrefix, child.NamespaceURI)
+                    _existingSitemapNsmgr.AddNamespace(_existingSitemapNsPrefix, rootNode.NamespaceURI)
 
                     sr.Close()
                     sr = Nothing
@@ -1430,20 +1430,20 @@ Public Class FormMain
             Dim xpath As String = "//" _
                             & _existingSitemapNsPrefix & ":" _
                             & sitemapNodeName.Loc
-            Dim temp As XmlNode = Nothing
+            Dim matchedNode As XmlNode = Nothing
             For Each locNode As XmlNode In _existingSitemap.SelectNodes(xpath, _existingSitemapNsmgr)
                 If locNode.InnerText = pageUrl Then
-                    temp = locNode
+                    matchedNode = locNode
                     Exit For
                 End If
             Next
 
             ' 所属するページ要素を取得
-            If Not temp Is Nothing Then
+            If Not matchedNode Is Nothing Then
                 ' The parent of loc is its url element, whose siblings carry changefreq and
                 ' priority.
-                temp = temp.ParentNode
-                For Each node As XmlNode In temp.ChildNodes
+                matchedNode = matchedNode.ParentNode
+                For Each node As XmlNode In matchedNode.ChildNodes
                     Select Case node.Name
                         Case sitemapNodeName.Changefreq
                             result.Changefreq = node.InnerText
@@ -1457,7 +1457,7 @@ Public Class FormMain
         ' Only the seven sitemap keywords are kept. An empty, missing or misspelled value becomes
         ' the site's DefaultChangefreq.
         Select Case result.Changefreq
-            Case "always", "hourly", "daily", "weekly", "monthly", "yearly", "never"
+            Case ChangefreqValue.Always, ChangefreqValue.Hourly, ChangefreqValue.Daily, ChangefreqValue.Weekly, ChangefreqValue.Monthly, ChangefreqValue.Yearly, ChangefreqValue.Never
                 ' ok
             Case Else
                 result.Changefreq = CurrentSiteValue.DefaultChangefreq
