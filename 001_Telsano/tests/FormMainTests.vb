@@ -11,7 +11,7 @@ Imports Xunit
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-''' <summary>Jobs 1-13 of the Visual Basic Sitemap Link Manager, through FormMain as the program starts it.</summary>
+''' <summary>The Visual Basic Sitemap Link Manager, through FormMain as the program starts it.</summary>
 Public Class FormMainTests
     Implements IDisposable
 

@@ -116,17 +116,17 @@ Namespace Telsano.AppCommon
             Dim title As String
             Dim message As String
 
-            Dim owner As AwUpdateInfo = GetUpdateInfo(id)
+            Dim updateInfo As AwUpdateInfo = GetUpdateInfo(id)
 
-            If owner.Name <> "" Then
-                title = owner.Name
+            If updateInfo.Name <> "" Then
+                title = updateInfo.Name
             Else
                 title = "確認"
             End If
 
             Try
                 Dim assemblyVersion As Version = _executingAssembly.GetName.Version
-                Dim dataVersion As New Version(owner.Version)
+                Dim dataVersion As New Version(updateInfo.Version)
 
                 Select Case assemblyVersion.CompareTo(dataVersion)
                     Case Is >= 0 '新規バージョンなし
@@ -136,20 +136,20 @@ Namespace Telsano.AppCommon
                         message = "このソフトウェアはアップデートされました。    "
                         message += vbCrLf + vbCrLf
                         message += "最新版のバージョン： " + dataVersion.ToString
-                        message += vbCrLf + "アップデート日付： " + owner.Date
-                        If owner.Message <> "" Then
+                        message += vbCrLf + "アップデート日付： " + updateInfo.Date
+                        If updateInfo.Message <> "" Then
                             message += vbCrLf + vbCrLf
-                            message += owner.Message
+                            message += updateInfo.Message
                         End If
 
-                        If owner.Url <> "" Then
+                        If updateInfo.Url <> "" Then
                             message += vbCrLf + vbCrLf
                             message += "ダウンロードしますか?    "
                             Dim result As DialogResult = MessageBox.Show(message, title, MessageBoxButtons.YesNo, MessageBoxIcon.Information)
                             If result = DialogResult.Yes Then
                                 Try
                                     Dim downloadUri As Uri = Nothing
-                                    If Uri.TryCreate(owner.Url, UriKind.Absolute, downloadUri) AndAlso _
+                                    If Uri.TryCreate(updateInfo.Url, UriKind.Absolute, downloadUri) AndAlso _
                                         (downloadUri.Scheme = Uri.UriSchemeHttp OrElse downloadUri.Scheme = Uri.UriSchemeHttps) Then
                                         System.Diagnostics.Process.Start(downloadUri.AbsoluteUri)
                                     End If
@@ -186,9 +186,9 @@ Namespace Telsano.AppCommon
 
                         _dataFileXmlDocument.XmlResolver = Nothing
                         _dataFileXmlDocument.LoadXml(xml)
-                        Dim e As XmlNode = _dataFileXmlDocument.SelectSingleNode("//*")
+                        Dim rootNode As XmlNode = _dataFileXmlDocument.SelectSingleNode("//*")
                         _dataFileNsmgr = New XmlNamespaceManager(_dataFileXmlDocument.NameTable)
-                        _dataFileNsmgr.AddNamespace(_dataFileNsPrefix, e.NamespaceURI)
+                        _dataFileNsmgr.AddNamespace(_dataFileNsPrefix, rootNode.NamespaceURI)
                         sr.Close()
                         sr = Nothing
                         stream.Close()

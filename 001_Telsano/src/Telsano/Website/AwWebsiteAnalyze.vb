@@ -112,9 +112,8 @@ Namespace Telsano.Website
                 RaiseEvent PageDataAdded(Me, New EventArgs())
             End If
 
-            Dim pageText As String = pageData.ContentText
             ' Relative links are resolved against the address the page was finally served from.
-            Dim linkUrlList As String = getLinkUrlList(If(pageData.Redirected, pageData.ResponseUrl, url), pageText)
+            Dim linkUrlList As String = getLinkUrlList(If(pageData.Redirected, pageData.ResponseUrl, url), pageData.ContentText)
             Dim linkUrlListArr() As String = Regex.Split(linkUrlList, CRLF)
             Dim linkUrl As String
             For Each linkUrl In linkUrlListArr
@@ -266,10 +265,8 @@ Namespace Telsano.Website
             Dim linkTagPtn As String = "(?i)(?<=<.*?a\s+href\s*=\s*)[\x22]?\s*\S+?\s*[\x22]?(?=(\s+\S+?)*?>)"
             Dim linkTagMatches As MatchCollection = Regex.Matches(pageText, linkTagPtn)
             Dim linkTagMatch As Match
-            Dim linkTagValue As String
             For Each linkTagMatch In linkTagMatches
-                linkTagValue = linkTagMatch.Value
-                Dim linkUrl As String = linkTagValue.Trim(""""c)
+                Dim linkUrl As String = linkTagMatch.Value.Trim(""""c)
                 linkUrl = linkUrl.Trim()
 
                 Dim baseUri As New Uri(url)
