@@ -1,11 +1,9 @@
 namespace AppInfo {
-    #region 6.3 公開開発環境情報
+    #region 公開開発環境情報
     /// <summary>
     /// アプリケーションの開発環境情報を保持する公開クラスです。
     /// </summary>
     public static class AppDevelopmentEnvironment {
-
-        // statemensts
 
         /// <summary>Microsoft Visual C#</summary>
         public const string CS = "Microsoft Visual C#";

@@ -1,12 +1,10 @@
 namespace AppInfo {
-    #region 6.1 公開エディション情報
+    #region 公開エディション情報
 
     /// <summary>
     /// アプリケーションエディション情報の公開クラスです。
     /// </summary>
     public static class AppEdition {
-
-        // statements
 
         /// <summary>軽量版エディションの定数名称</summary>
         public const string LightEdition = "Light Edition";

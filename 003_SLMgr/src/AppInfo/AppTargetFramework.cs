@@ -1,11 +1,9 @@
 namespace AppInfo {
-    #region 6.2　公開ターゲット .NET Framework 情報
+    #region 公開ターゲット .NET Framework 情報
     /// <summary>
     /// アプリケーションが対応している .NET Framework の情報を保持する公開クラスです。
     /// </summary>
     public static class AppTargetFramework {
-
-        // statemensts
 
         /// <summary>Microsoft .NET Framework 1.0</summary>
         public const string DNF10 = "Microsoft .NET Framework 1.0";
