@@ -10,7 +10,7 @@ using Xunit;
 [assembly: CollectionBehavior(DisableTestParallelization = true)]
 
 /// <summary>
-/// 003's AwDlgLicense (job 17). The key handed in is one nobody can type, so only the trial opens
+/// 003's AwDlgLicense. The key handed in is one nobody can type, so only the trial opens
 /// the dialog; no test registers.
 /// </summary>
 public class LicenseTests : IDisposable

@@ -12,31 +12,27 @@ namespace SLMgr
         /// <summary>
         /// Extensions are listed separated by spaces, with no leading dots.
         /// </summary>
-        public static string TargetExtensions = "html htm shtml shtm text txt asp aspx";
+        public static string TargetExtensions = TargetExtensionsDefaultValue;
 
         public static bool IncludeEndsWithSlash = true;
 
         public static bool IncludeExternalDetailed = true;
 
-        /// <summary>
-        /// This default must stay identical to the initial TargetExtensions value so that resetting
-        /// gives the same list.
-        /// </summary>
         public const string TargetExtensionsDefaultValue = "html htm shtml shtm text txt asp aspx";
 
         public const string XmlnsDefaultValue = "http://www.sitemaps.org/schemas/sitemap/0.9";
 
-        public static string Xmlns = "http://www.sitemaps.org/schemas/sitemap/0.9";
+        public static string Xmlns = XmlnsDefaultValue;
 
         /// <summary>
         /// The value should be one of the LastmodFormatValue constants.
         /// </summary>
-        public static string LastmodFormat = "yyyy-MM-dd";
+        public static string LastmodFormat = LastmodFormatValue.yyyyMMdd;
 
         /// <summary>
         /// The changefreq value uses a ChangefreqValue string, and priority is held as text.
         /// </summary>
-        public static string DefaultChangefreq = "monthly";
+        public static string DefaultChangefreq = ChangefreqValue.Monthly;
 
         public static string DefaultPriority = "0.5";
 

@@ -125,24 +125,24 @@ namespace Telsano.AppCommon {
 					info.Id = id;
 					// 取得したノードの親が該当する XML ノードになるので、親ノードの下にある子ノードの値を格納する
 					node = node.ParentNode;
-					foreach( XmlNode cNode in node.ChildNodes ) {
+					foreach( XmlNode childNode in node.ChildNodes ) {
 						// Matching uses the node's qualified Name, so children carrying a prefix
 						// would not match these constants.
-						switch( cNode.Name ) {
+						switch( childNode.Name ) {
 							case nodeName.Name:
-								info.Name = cNode.InnerText;
+								info.Name = childNode.InnerText;
 								break;
 							case nodeName.Version:
-								info.Version = cNode.InnerText;
+								info.Version = childNode.InnerText;
 								break;
 							case nodeName.Url:
-								info.Url = cNode.InnerText;
+								info.Url = childNode.InnerText;
 								break;
 							case nodeName.Date:
-								info.Date = cNode.InnerText;
+								info.Date = childNode.InnerText;
 								break;
 							case nodeName.Message:
-								info.Message = cNode.InnerText;
+								info.Message = childNode.InnerText;
 								break;
 							default:
 								break;
@@ -162,7 +162,7 @@ namespace Telsano.AppCommon {
 			AwUpdateInfo info = GetUpdateInfo( id );
 			string caption;
 			if( info.Name != "" ) {
-				caption = info.Name ;
+				caption = info.Name;
 			} else {
 				caption = "確認";
 			}
