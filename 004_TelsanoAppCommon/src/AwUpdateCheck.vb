@@ -149,7 +149,7 @@ Public Class AwUpdateCheck
 						If Uri.TryCreate(updateInfo.Url, UriKind.Absolute, downloadUri) _
 						AndAlso (downloadUri.Scheme = Uri.UriSchemeHttp _
 						OrElse downloadUri.Scheme = Uri.UriSchemeHttps) Then
-							Dim p As Process = Process.Start(downloadUri.AbsoluteUri)
+							Process.Start(downloadUri.AbsoluteUri)
 						End If
 					Catch
 					End Try
@@ -162,9 +162,9 @@ Public Class AwUpdateCheck
 			End If
 
 		Catch
-			Dim messageCantNotConnect As String = _
+			Dim messageCannotConnect As String = _
 				"アップデート情報を取得できませんでした。    "
-			MessageBox.Show( messageCantNotConnect, "確認", _
+			MessageBox.Show( messageCannotConnect, "確認", _
 							 MessageBoxButtons.OK, MessageBoxIcon.Information )
 		End Try
 

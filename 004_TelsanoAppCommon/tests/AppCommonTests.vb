@@ -7,8 +7,8 @@ Imports Xunit
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' The library's AwDlgLicense (job 17) and AwUpdateCheck (job 18). The key handed in is one nobody
-''' can type, so only the trial opens the dialog; no test registers.
+''' The library's AwDlgLicense and AwUpdateCheck. The key handed in is one nobody can type, so
+''' only the trial opens the dialog; no test registers.
 ''' </summary>
 Public Class AppCommonTests
     Implements IDisposable
