@@ -12,7 +12,7 @@ using Xunit;
 
 [assembly: CollectionBehavior(DisableTestParallelization = true)]
 
-/// <summary>Jobs 14-16 of the Start launcher, through FormMain as Program creates it.</summary>
+/// <summary>The Start launcher, through FormMain as Program creates it.</summary>
 public class FormMainTests : IDisposable
 {
     static readonly string Dir = Application.StartupPath;

@@ -173,15 +173,14 @@ namespace Start {
 					_radio_A[a].Checked = _enabled_A[a];
 				}
 
-				string[] req = _settings.Requirements;
-				string sreq = "";
-				foreach(string r in req) {
+				string requirements = "";
+				foreach(string r in _settings.Requirements) {
 					if(r != "") {
-						if(sreq != "") sreq += "\r\n";
-						sreq += r;
+						if(requirements != "") requirements += "\r\n";
+						requirements += r;
 					}
 				}
-				richRequirements.Text = sreq;
+				richRequirements.Text = requirements;
 
 			} catch {
 			} finally {
