@@ -539,8 +539,8 @@ Public Class FormMain
             Return
         End If
 
-        Dim MESSAGE2 As String = "ファイルを作成しました。    "
-        MessageBox.Show(MESSAGE2, "確認", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        Dim MESSAGE As String = "ファイルを作成しました。    "
+        MessageBox.Show(MESSAGE, "確認", MessageBoxButtons.OK, MessageBoxIcon.Information)
 
         ' 待機カーソル解除
         Me.Cursor = Cursors.Default

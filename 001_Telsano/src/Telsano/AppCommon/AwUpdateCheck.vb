@@ -162,8 +162,8 @@ Namespace Telsano.AppCommon
                         End If
                 End Select
             Catch
-                Dim message2 As String = "アップデート情報を取得できませんでした。    "
-                MessageBox.Show(message2, "確認", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                message = "アップデート情報を取得できませんでした。    "
+                MessageBox.Show(message, "確認", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End Try
         End Sub
 
