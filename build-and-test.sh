@@ -11,7 +11,14 @@ rm -rf test-results && mkdir test-results
 for tests in 00*/tests/bin/Debug/net48/*.Tests.dll; do
     dir=$(dirname "$tests")
     name=$(basename "$tests" .dll)
-    timeout 900 xvfb-run -a mono "$dir/xunit.console.exe" "$tests" -parallel none -noshadow \
-        -xml "test-results/$name.xml" || status=1
+    # Now and then the fresh Xvfb refuses the first connection; only that run is started again.
+    for attempt in 1 2; do
+        timeout 900 xvfb-run -a mono "$dir/xunit.console.exe" "$tests" -parallel none -noshadow \
+            -xml "test-results/$name.xml" > "test-results/$name.log" 2>&1
+        rc=$?
+        grep -q "Could not open display" "test-results/$name.log" || break
+    done
+    cat "test-results/$name.log"
+    [ $rc -eq 0 ] || status=1
 done
 exit $status
